@@ -1,0 +1,47 @@
+Imports System
+Imports System.Drawing
+
+Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
+
+    Public Class Draw
+
+        ''' <summary>
+        ''' Packs the colour into the GDI COLORREF layout 0x00BBGGRR, with red in the low byte and
+        ''' blue in bits 16 to 23. For example, (255,0,0) gives &amp;HFF.
+        ''' </summary>
+        Private Shared Function GetColorRef(ByVal value As Color) As UInteger
+            Return CUInt(CUInt(0) Or CUInt(CInt(value.B) << 16) Or CUInt(CInt(value.G) << 8) Or value.R)
+        End Function
+
+        Public Shared Sub FillRoundedRectangle(ByVal graphics As Graphics, ByVal border As Color, ByVal background As Color, ByVal rectangle As Rectangle, ByVal iDiameter As Integer)
+
+            Dim ref As UInteger = GetColorRef(background)
+            Dim ref1 As UInteger = GetColorRef(border)
+            ' The HDC is released in Finally so the Graphics can be used again even if a native
+            ' call throws.
+            Dim iHdc As IntPtr = graphics.GetHdc()
+            Try
+
+                Dim iSolidBrush As IntPtr = NativeMethods.CreateSolidBrush(ref)
+                Dim pObj As IntPtr = NativeMethods.SelectObject(iHdc, iSolidBrush)
+
+                NativeMethods.RoundRect(iHdc, rectangle.Left, rectangle.Top, rectangle.Width, rectangle.Height, iDiameter, iDiameter)
+                Dim iSolidBrush1 As IntPtr = NativeMethods.CreateSolidBrush(ref1)
+
+                NativeMethods.SelectObject(iHdc, iSolidBrush1)
+
+                NativeMethods.SelectObject(iHdc, pObj)
+                NativeMethods.DeleteObject(iSolidBrush)
+                NativeMethods.DeleteObject(iSolidBrush1)
+
+            Finally
+
+                graphics.ReleaseHdc(iHdc)
+
+            End Try
+
+        End Sub
+
+    End Class
+
+End Namespace

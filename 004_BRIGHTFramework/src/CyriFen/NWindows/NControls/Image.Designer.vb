@@ -1,0 +1,36 @@
+Imports System.ComponentModel
+
+Namespace CyriFen.NWindows.NControls
+    Partial Class Image
+        Inherits Control
+
+        <System.Diagnostics.DebuggerNonUserCode()> _
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            Try
+                If disposing AndAlso components IsNot Nothing Then
+                    components.Dispose()
+                End If
+            Finally
+                MyBase.Dispose(disposing)
+            End Try
+        End Sub
+
+        'Required by the Windows Form Designer
+        Private components As IContainer
+
+        'NOTE: The following procedure is required by the Windows Form Designer
+        'It can be modified using the Windows Form Designer.  
+        'Do not modify it using the code editor.
+        <System.Diagnostics.DebuggerStepThrough()> _
+        Private Sub InitializeComponent()
+            Me.SuspendLayout()
+            ' 
+            ' Image
+            ' 
+            Me.TabStop = False
+            Me.ResumeLayout(False)
+
+        End Sub
+
+    End Class
+End Namespace
