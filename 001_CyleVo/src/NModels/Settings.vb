@@ -18,10 +18,8 @@ Public Class Settings
         Dim retInstance As DirectoryInfo = Nothing
         Dim lPath As String = _folder
         ' When pFolder is Nothing, a "Log" folder beside this assembly is used.
-        If (lPath Is Nothing) Then lPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\Log"
+        If (lPath Is Nothing) Then lPath = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase).LocalPath) & "\Log"
 
-        ' Removes the 6-character "file:\" prefix left over from the CodeBase URI.
-        If lPath.StartsWith("file:\") Then lPath = lPath.Substring(6)
         retInstance = New DirectoryInfo(lPath)
         ' Creates the folder again if it was deleted while the program is running.
         If (Not retInstance.Exists()) Then retInstance.Create()
