@@ -30,7 +30,9 @@ namespace DorsaBex
     public enum ReaderType
     {
         ISO,
-        BARCODE
+        BARCODE,
+        USB1845_2D_HID,
+        RFID
     } 
 
     public enum ReadingError
@@ -160,7 +162,7 @@ namespace DorsaBex
                 // the three-letter wire prefixes exactly.
                 string inputtext = command.ToString()+Parameter;
                 outbuffer = _StringToByteArray(inputtext);
-                ret = CEAPI.WriteFile(handlerComunication, outbuffer, (UInt32)(outbuffer.Length*2), out numberofwrittenbytes, IntPtr.Zero);               
+                ret = CEAPI.WriteFile(handlerComunication, outbuffer, (UInt32)outbuffer.Length, out numberofwrittenbytes, IntPtr.Zero);               
             }
             return ret;
         }

@@ -93,7 +93,7 @@ Friend Module Index
 
             '
             ' Update
-            Log.mWrite(CyleVo.NEnums.EState.FAILURE, message)
+            Log.mWrite(CyleVo.NEnums.EState.FAILED, message)
         End Try
 
         '
@@ -138,9 +138,9 @@ Friend Module Index
 
             '
             ' Update
-            Log.mWrite(CyleVo.NEnums.EState.SUCCESS, "State is set to '" & iState & "'.")
+            Log.mWrite(CyleVo.NEnums.EState.OK, "State is set to '" & iState & "'.")
         Catch exception As Exception
-            Log.mWrite(CyleVo.NEnums.EState.FAILURE, exception)
+            Log.mWrite(CyleVo.NEnums.EState.FAILED, exception)
         End Try
     End Sub
 

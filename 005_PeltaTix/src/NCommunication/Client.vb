@@ -88,7 +88,7 @@ Namespace NCommunication
 				' Every exception, including connection failures, is logged and turned into False.
 				' mConnect never throws to its caller, but mGetSessionGUID turns its False into an
 				' exception.
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -116,7 +116,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -140,7 +140,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -164,7 +164,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -191,7 +191,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -218,7 +218,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -242,7 +242,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -266,7 +266,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -295,7 +295,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -322,7 +322,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -347,7 +347,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -375,7 +375,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -411,7 +411,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _success
@@ -447,7 +447,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _success
@@ -477,7 +477,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _success
@@ -513,7 +513,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _success
@@ -544,7 +544,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _success
@@ -575,7 +575,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -604,7 +604,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -656,7 +656,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _success
@@ -682,7 +682,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -713,7 +713,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _return
@@ -733,7 +733,7 @@ Namespace NCommunication
 					End If
 				End Using
 			Catch ex As Exception
-				Log.mWrite(CyleVo.NEnums.EState.ERROR, ex)
+				Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
 			End Try
 
 			Return _success

@@ -93,7 +93,7 @@ Public Class Connection
             End If
 
         Catch ex As Exception
-            Log.mWrite(NEnums.EState.Failure, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
     End Sub
 
@@ -141,7 +141,7 @@ Public Class Connection
             Next
 
         Catch ex As Exception
-            Log.mWrite(NEnums.EState.Failure, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
 
         'return
@@ -204,11 +204,11 @@ Public Class Connection
             result = True
 
         Catch ex As UriFormatException
-            Log.mWrite(NEnums.EState.Failure, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
         Catch ex As WebException
-            Log.mWrite(NEnums.EState.Failure, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
         Catch ex As Exception
-            Log.mWrite(NEnums.EState.Failure, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
 
         'return

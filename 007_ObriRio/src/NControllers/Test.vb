@@ -110,7 +110,7 @@ Public Class Test
 
     Private Function mHasDialup() As Boolean
         ' Opening the connection is a side effect that stays in place for the checks after it.
-        Manager.mTurnDailup(Manager.EState.Open)
+        Manager.mTurnDailup(Manager.EState.ON)
 
         Return Manager.mIsDialup
     End Function

@@ -61,7 +61,7 @@ Public Class Exchange
 #Region "Wizard"
 
     Private Sub mStepConnect()
-        Manager.mTurnDailup(Manager.EState.OPEN)
+        Manager.mTurnDailup(Manager.EState.ON)
 
         _client = Memory.pClient
 
@@ -108,7 +108,7 @@ Public Class Exchange
             datFile.CopyTo(newDir.FullName + "/" + datFile.Name)
         Next
 
-        For Each dir In backupDir.GetDirectories()
+        For Each dir As DirectoryInfo In backupDir.GetDirectories()
             ' Every folder in the backup directory must be named yyyyMMdd-HHmmss-n. Any other
             ' folder makes Substring or CInt throw and fails the backup step.
             Dim dirDate = New Date(CInt(dir.Name.Substring(0, 4)), CInt(dir.Name.Substring(4, 2)), CInt(dir.Name.Substring(6, 2)), CInt(dir.Name.Substring(9, 2)), CInt(dir.Name.Substring(11, 2)), CInt(dir.Name.Substring(13, 2)))
@@ -176,7 +176,7 @@ Public Class Exchange
 
         ' Polls once a second, so a 60 second timeout gives about 60 server checks.
         While Not (_setName Is Nothing OrElse DateTime.Now >= timeout)
-            Dim fileInfo = _client.mFileInfo(EFileDirection.FROM_SERVER, "Exp_CommOk" + _setName + ".dat")
+            Dim fileInfo = _client.mFileInfo(EFileDirection.TOCLIENT, "Exp_CommOk" + _setName + ".dat")
 
             If Not fileInfo Is Nothing AndAlso fileInfo.pFileExists Then
                 valid = True
@@ -199,7 +199,7 @@ Public Class Exchange
             Return
         End If
 
-        Dim fileList = _client.mFileList(EFileDirection.FROM_SERVER)
+        Dim fileList = _client.mFileList(EFileDirection.TOCLIENT)
 
         If fileList Is Nothing Then
             Throw New Exception("File list not found.")

@@ -69,7 +69,7 @@ Namespace BRIGHT_Framework.NCommon
 
         Private Sub New()
             ' Bepalen File
-            Dim location As String = Reflection.Assembly.GetCallingAssembly().GetName().CodeBase
+            Dim location As String = New Uri(Reflection.Assembly.GetCallingAssembly().GetName().CodeBase).LocalPath
             _applicationName = Path.GetFileName(location)
             _applicationPath = Path.GetDirectoryName(location)
         End Sub
@@ -307,7 +307,7 @@ Namespace BRIGHT_Framework.NCommon
             Dim Lo_I As Integer, Lm_I As Integer, In_StringCode As String
             BS_TlfLicCode_ItemsNaarCode = False
             BS_TlfCodePL_Activeren()
-            Randomize(Timer)
+            Randomize(DateAndTime.Timer)
             '
             ' Conversie data naar codes, invulling codewaarden
             '
@@ -335,7 +335,7 @@ Namespace BRIGHT_Framework.NCommon
             '
             ' Codes naar plaatposities
             Do
-                Lm_I = Rnd(Timer) * 9
+                Lm_I = Rnd(DateAndTime.Timer) * 9
             Loop Until Not (Bs_LicentieCodeLPs = Lm_I)
             Bs_LicentieCodeLPs = Lm_I
             Uit_ItemWaarde = Uit_ItemWaarde & Right(CStr(10 + Lm_I), 1)
@@ -481,7 +481,7 @@ Namespace BRIGHT_Framework.NCommon
 
                         Bs_BrightLicEJr = Year(l_DirectorySpecification.Value)
                         Bs_BrightLicMnd = Month(l_DirectorySpecification.Value)
-                        Bs_BrightLicDag = Day(l_DirectorySpecification.Value)
+                        Bs_BrightLicDag = DateAndTime.Day(l_DirectorySpecification.Value)
                         Bs_BrightLicUur = Hour(l_DirectorySpecification.Value)
                         Bs_BrightLicMin = Minute(l_DirectorySpecification.Value)
                         Bs_BrightLicSec = Second(l_DirectorySpecification.Value)
@@ -737,7 +737,7 @@ ErrorHandler:
 
                         Bs_BrightLicEJr = Year(l_DirectorySpecification.Value)
                         Bs_BrightLicMnd = Month(l_DirectorySpecification.Value)
-                        Bs_BrightLicDag = Day(l_DirectorySpecification.Value)
+                        Bs_BrightLicDag = DateAndTime.Day(l_DirectorySpecification.Value)
                         Bs_BrightLicUur = Hour(l_DirectorySpecification.Value)
                         Bs_BrightLicMin = Minute(l_DirectorySpecification.Value)
                         Bs_BrightLicSec = Second(l_DirectorySpecification.Value)
@@ -798,7 +798,7 @@ ErrorHandler:
 
                 Bs_BrightLicEJr = Year(l_DirectorySpecification.Value)
                 Bs_BrightLicMnd = Month(l_DirectorySpecification.Value)
-                Bs_BrightLicDag = Day(l_DirectorySpecification.Value)
+                Bs_BrightLicDag = DateAndTime.Day(l_DirectorySpecification.Value)
                 Bs_BrightLicUur = Hour(l_DirectorySpecification.Value)
                 Bs_BrightLicMin = Minute(l_DirectorySpecification.Value)
                 Bs_BrightLicSec = Second(l_DirectorySpecification.Value)
@@ -898,7 +898,7 @@ ErrorHandler:
                 Case Else
             End Select
             LsItemWaarde = LsItemWaarde & Right(CStr(100 + Bs_TlfLicLockPrg), 2)
-            LsItemWaarde = LsItemWaarde & Right(StrDup(5, "0") & CStr(Int(99999 * Rnd(Rnd(Timer)))), 5)
+            LsItemWaarde = LsItemWaarde & Right(StrDup(5, "0") & CStr(Int(99999 * Rnd(Rnd(DateAndTime.Timer)))), 5)
             For Lo_I = 1 To 32
                 In_TotalWaarde = In_TotalWaarde + Val(Mid(LsItemWaarde, Lo_I, 1)) * BS_CheckCd(Lo_I)
             Next
@@ -907,7 +907,7 @@ ErrorHandler:
             '
             ' Codes naar plaatposities
             Do
-                Lm_I = Rnd(Timer) * 9
+                Lm_I = Rnd(DateAndTime.Timer) * 9
             Loop Until Not (Bs_LicentieCodeLPs = Lm_I)
             Bs_LicentieCodeLPs = Lm_I
             LsItemWaarde = LsItemWaarde & Right(CStr(10 + Lm_I), 1)
@@ -951,7 +951,7 @@ ErrorHandler:
                 Case vbDate 'Datum
                     Select Case In_Waarde
                         Case 0
-                            If Year(In_Waarde) = 1899 And Month(In_Waarde) = 12 And Day(In_Waarde) = 30 And Hour(In_Waarde) = 0 And Minute(In_Waarde) = 0 And Second(In_Waarde) = 0 Then
+                            If Year(In_Waarde) = 1899 And Month(In_Waarde) = 12 And DateAndTime.Day(In_Waarde) = 30 And Hour(In_Waarde) = 0 And Minute(In_Waarde) = 0 And Second(In_Waarde) = 0 Then
                                 Bs_IsNothing = False
                             End If
                         Case Is > 0
@@ -980,7 +980,7 @@ ErrorHandler:
                 Ini.mSet(CStr(In_Flnm), CStr(In_Group), CStr(In_Item), CStr(In_Cont))
                 Bs_SaveINI = True
             Catch ex As Exception
-                Log.mWrite(NEnums.EState.[Error], ex)
+                Log.mWrite(NEnums.EState.FAILED, ex)
             End Try
         End Function
         '****** Taaloplossing t/m versie 1.40.xx (tijdelijk)
@@ -991,7 +991,7 @@ ErrorHandler:
         Sub BS_MsgBoxErr(Optional ByVal In_Melding As String = "", Optional ByVal In_LogExtraTekst As String = "", Optional ByVal In_AlleenLogJN As Boolean = False)
             '*** Invullen tijdelijke tekst 'Err' +'logfile' 
 
-            Log.mWrite(NEnums.EState.[Error], In_Melding)
+            Log.mWrite(NEnums.EState.FAILED, In_Melding)
 
         End Sub
         '****** Uitsluitend melding (indien gewenst ook log-file vullen)  
@@ -1000,11 +1000,11 @@ ErrorHandler:
 
             Select Case iMsgBoxStyle
                 Case MsgBoxStyle.Information
-                    Log.mWrite(NEnums.EState.Info, iMessage)
+                    Log.mWrite(NEnums.EState.OK, iMessage)
                 Case MsgBoxStyle.Critical
-                    Log.mWrite(NEnums.EState.[Error], iMessage)
+                    Log.mWrite(NEnums.EState.FAILED, iMessage)
                 Case Else
-                    Log.mWrite(NEnums.EState.[Error], iMessage)
+                    Log.mWrite(NEnums.EState.FAILED, iMessage)
             End Select
         End Sub
 

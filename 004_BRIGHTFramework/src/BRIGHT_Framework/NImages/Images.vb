@@ -74,6 +74,10 @@ Namespace BRIGHT_Framework.NImages
       TRASH
       UPDATE
       '=====================
+      GRAPHIC_MARK_ANCHOR
+      ANIMATION_SYNCHRONIZING_32
+      ICON_GREEN_16
+      ICON_RED_16
     End Enum
 #End Region
 
@@ -183,6 +187,10 @@ Namespace BRIGHT_Framework.NImages
       Images._imagePath.Add(EImages.SYNCHRONIZE, "IconSynchronize.png")
       Images._imagePath.Add(EImages.TRASH, "IconTrash.png")
       Images._imagePath.Add(EImages.UPDATE, "IconUpdate.png")
+      Images._imagePath.Add(EImages.GRAPHIC_MARK_ANCHOR, "GraphicMarkAnchor.png")
+      Images._imagePath.Add(EImages.ANIMATION_SYNCHRONIZING_32, "AnimationSynchronizing32.png")
+      Images._imagePath.Add(EImages.ICON_GREEN_16, "IconGreen16.png")
+      Images._imagePath.Add(EImages.ICON_RED_16, "IconRed16.png")
 
     End Sub
 #End Region

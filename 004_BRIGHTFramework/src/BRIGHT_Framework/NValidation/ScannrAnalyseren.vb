@@ -47,7 +47,7 @@ Namespace BRIGHT_Framework.NValidation
 
       Catch ex As Exception
 
-        CyleVo.Log.mWrite(EState.errExcept, ex)
+        CyleVo.Log.mWrite(EState.FAILED, ex)
         ' Any error escaping the engines turns into an invalid result, so callers never see an
         ' exception.
         _Response.IsValid = False
@@ -146,10 +146,10 @@ Namespace BRIGHT_Framework.NValidation
         ' Only IsValid is compared. Differences in the parsed country, number or remark are not
         ' logged.
         If rsp.IsValid <> rspb.IsValid Then
-          Log.mWrite(EState.diff, String.Format("Difference: ScannrAnalyseren :: mAnalyse({0}, {1}, {2})  {3} <> {4} ", iTagCountry, iTagNumber, iAnimalType, rsp.IsValid, rspb.IsValid))
+          Log.mWrite(EState.WARNING, String.Format("Difference: ScannrAnalyseren :: mAnalyse({0}, {1}, {2})  {3} <> {4} ", iTagCountry, iTagNumber, iAnimalType, rsp.IsValid, rspb.IsValid))
         End If
       Catch ex As Exception
-        Log.mWrite(EState.errExcept, ex)
+        Log.mWrite(EState.FAILED, ex)
 
       End Try
 

@@ -1,4 +1,4 @@
-Namespace CyriFen.NToolbox
+Namespace BRIGHT_Framework.NToolbox
 ''' <summary>
 ''' Reflection helpers over an enum's members. The public static fields of an enum type are exactly
 ''' its named members.

@@ -1,4 +1,4 @@
-Namespace CyriFen.NValidation
+Namespace BRIGHT_Framework.NValidation
     'Verantwoordelijk voor het terugleiden uit de standaard scancodes
     Partial Public Class ScannrAnalyseren
 

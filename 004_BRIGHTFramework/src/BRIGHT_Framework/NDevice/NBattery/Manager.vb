@@ -42,7 +42,7 @@ Namespace BRIGHT_Framework.NDevice.NBattery
                     End If
                 Catch ex As Exception
                     ' Logged and not rethrown, so a failure here still lets the second call run.
-                    CyleVo.Log.mWrite(CyleVo.NEnums.EState.Failure, ex)
+                    CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
                 End Try
             End If
 
@@ -60,7 +60,7 @@ Namespace BRIGHT_Framework.NDevice.NBattery
                         End If
                     End If
                 Catch ex As Exception
-                    CyleVo.Log.mWrite(CyleVo.NEnums.EState.Failure, ex)
+                    CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
                 End Try
             End If
 

@@ -18,7 +18,7 @@ Namespace BRIGHT_Framework.NDevice.NScanner
 					lResult = _scanners(iType)
 
 				Catch lEx As Exception
-					NLog.Log.mWrite(NLog.NEnums.EState.ERROR, lEx)
+					NLog.Log.mWrite(NLog.NEnums.EState.FAILED, lEx)
 				End Try
 			End If
 
@@ -43,7 +43,7 @@ Namespace BRIGHT_Framework.NDevice.NScanner
 					_scanners.Remove(lKeyValuePair.Key)
 
 				Catch lEx As Exception
-					NLog.Log.mWrite(NLog.NEnums.EState.ERROR, lEx)
+					NLog.Log.mWrite(NLog.NEnums.EState.FAILED, lEx)
 				End Try
 			Next
 		End Sub

@@ -55,7 +55,7 @@ Namespace BRIGHT_Framework.NDevice.NScanner
 				RaiseEvent eScanned(iType, iBarcode)
 
 			Catch lEx As Exception
-				NLog.Log.mWrite(NLog.NEnums.EState.ERROR, lEx)
+				NLog.Log.mWrite(NLog.NEnums.EState.FAILED, lEx)
 				MsgBox("Failed raising eScanned", MsgBoxStyle.Critical)
 			End Try
 		End Sub

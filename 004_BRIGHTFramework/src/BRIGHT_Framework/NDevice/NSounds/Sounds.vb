@@ -90,7 +90,7 @@ Namespace BRIGHT_Framework.NDevice.NSounds
 				lVolume = lVolumeLong / &HFFFF * 100
 
 			Catch lEx As Exception
-				NLog.Log.mWrite(NLog.NEnums.EState.ERROR, lEx)
+				NLog.Log.mWrite(NLog.NEnums.EState.FAILED, lEx)
 			End Try
 
 			Return lVolume
@@ -114,7 +114,7 @@ Namespace BRIGHT_Framework.NDevice.NSounds
 				waveOutSetVolume(IntPtr.Zero, newVolume)
 
 			Catch lEx As Exception
-				NLog.Log.mWrite(NLog.NEnums.EState.ERROR, lEx)
+				NLog.Log.mWrite(NLog.NEnums.EState.FAILED, lEx)
 			End Try
 		End Sub
 

@@ -52,7 +52,7 @@ Namespace BRIGHT_Framework.NWindows.NControls
                 mPaintBorder(iEventArgs)
 
             Catch iEx As Exception
-                CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILURE, iEx)
+                CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, iEx)
             End Try
         End Sub
 

@@ -1,18 +1,18 @@
-Imports CyriFen.BS_Tools.BS_System
+Imports BRIGHT_Framework.BS_Tools.BS_System
 Imports OpenNETCF.Desktop.Communication
-Imports CyriFen.NTools
-Imports CyriFen.NTools.NSystem
+Imports BRIGHT_Framework.NTools
+Imports BRIGHT_Framework.NTools.NSystem
 Imports System.IO
 Imports System.Windows.Forms
 Imports OpenNETCF.Net
 Imports OpenNETCF.Net.Ras
-Imports CyriFen.NToolbox
+Imports BRIGHT_Framework.NToolbox
 Imports OpenNETCF.IO
-Imports CyriFen.NToolbox.NStreams
+Imports BRIGHT_Framework.NToolbox.NStreams
 Imports System.Runtime.InteropServices
 Imports CyleVo
 
-Namespace CyriFen.BS_Tools.BS_System
+Namespace BRIGHT_Framework.BS_Tools.BS_System
 ''' <summary>
 ''' Shared helpers for launching processes, app folder paths, the running and shutdown state files,
 ''' and the version string.
@@ -64,10 +64,9 @@ Public Class Application
         Dim currentAssembly As System.Reflection.Assembly
         Dim currentAssemblyDir As String
         currentAssembly = System.Reflection.Assembly.GetExecutingAssembly()
-        currentAssemblyDir = System.IO.Path.GetDirectoryName(currentAssembly.GetName().CodeBase)
+        currentAssemblyDir = System.IO.Path.GetDirectoryName(New Uri(currentAssembly.GetName().CodeBase).LocalPath)
         Dim lUri As New Uri(currentAssemblyDir)
-        ' LocalPath turns the code base into a file path; the trailing backslash lets callers
-        ' append names such as "States\" directly.
+        ' The trailing backslash lets callers append names such as "States\" directly.
         lResult = lUri.LocalPath & "\"
 
         Return lResult
@@ -130,23 +129,25 @@ Public Class Application
             Try
                 _fileStream = New FileStream(lFileName, FileMode.Open, FileAccess.Read, FileShare.None)
             Catch ex As Exception
-                Log.mWrite(NEnums.EState.Report, "Failed creating mutex of '" & mGetCurrectExecutable() & "'.")
+                Log.mWrite(NEnums.EState.WARNING, "Failed creating mutex of '" & mGetCurrectExecutable() & "'.")
             End Try
         End If
         If iState = False Then
             Try
                 If _fileStream IsNot Nothing Then _fileStream.Close()
             Catch ex As Exception
-                Log.mWrite(NEnums.EState.Report, "Failed releasing mutex of '" & mGetCurrectExecutable() & "'.")
+                Log.mWrite(NEnums.EState.WARNING, "Failed releasing mutex of '" & mGetCurrectExecutable() & "'.")
             End Try
         End If
     End Sub
 
     Private Shared Sub mSetApplicationShutdown(ByVal iState As EShutdownAction)
         Dim lFileName As String = pApplicationStates & "SHUTDOWN.txt"
-        ' Any action other than NONE creates or overwrites SHUTDOWN.txt with a fixed banner.
+        ' Any action other than NONE creates or overwrites SHUTDOWN.txt with a fixed banner;
+        ' SILENT puts "1" on its first line, which mGetApplicationShutdown reads back as SILENT.
         If iState <> EShutdownAction.NONE Then
             Dim lStreamWriter As New StreamWriter(lFileName)
+            If iState = EShutdownAction.SILENT Then lStreamWriter.WriteLine("1")
             lStreamWriter.WriteLine("////////////////////\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\\")
             lStreamWriter.WriteLine("//////////      SHUTDOWN      \\\\\\\\\\\\\\\\\\\\")
             lStreamWriter.WriteLine("////////// CHECK FOR EXISTING \\\\\\\\\\\\\\\\\\\\")
@@ -196,7 +197,7 @@ Public Class Application
                 If exeName.EndsWith(".vshost.exe") Then
                     exeName = exeName.Substring(0, exeName.Length - ".vshost.exe".Length) & ".exe"
                 End If
-                assembly = System.Reflection.Assembly.LoadFrom(exeName)
+                assembly = System.Reflection.Assembly.LoadFrom(IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, exeName))
                 Dim lAttributeTypeFullName As String
 
                 lAttributeTypeFullName = "System.Reflection.AssemblyInformationalVersionAttribute"

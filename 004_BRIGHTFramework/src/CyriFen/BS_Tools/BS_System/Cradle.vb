@@ -1,7 +1,7 @@
 Imports System.Net.Sockets
 Imports System.Net
 Imports Microsoft.WindowsMobile.Status
-Namespace CyriFen.BS_Tools.BS_System
+Namespace BRIGHT_Framework.BS_Tools.BS_System
 Public Class Cradle
 
     ''' <summary>

@@ -7,9 +7,9 @@ Imports System.Windows.Forms
 
 Imports System
 Imports System.Runtime.InteropServices
-Imports CyriFen.BS_Tools.BS_System
+Imports BRIGHT_Framework.BS_Tools.BS_System
 
-Namespace CyriFen.BS_Tools.BS_System
+Namespace BRIGHT_Framework.BS_Tools.BS_System
 ''' <summary>
 ''' Model detection, model-specific key codes, key injection, beeps and the hardware device ID.
 ''' </summary>

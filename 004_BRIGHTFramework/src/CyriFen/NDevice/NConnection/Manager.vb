@@ -1,7 +1,7 @@
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text.RegularExpressions
-Imports CyriFen.NWindows
+Imports BRIGHT_Framework.NWindows
 Imports OpenNETCF.Net
 Imports OpenNETCF.WindowsMobile
 Imports Microsoft.Win32
@@ -10,7 +10,7 @@ Imports System.Threading
 Imports Symbol.Fusion
 Imports Symbol.WPAN.Bluetooth
 
-Namespace CyriFen.NDevice.NConnection
+Namespace BRIGHT_Framework.NDevice.NConnection
 
 ''' <summary>
 ''' Shared helpers that check and switch the device's connections. All state is held in shared

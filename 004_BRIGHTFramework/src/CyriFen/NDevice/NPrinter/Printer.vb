@@ -1,10 +1,10 @@
 Imports System.IO
 Imports System.IO.Ports
 Imports System.Text
-Imports CyriFen.NDevice.NConnection
-Imports CyriFen.NWindows.NForms.NTemplates
+Imports BRIGHT_Framework.NDevice.NConnection
+Imports BRIGHT_Framework.NWindows.NForms.NTemplates
 Imports ValteVio
-Namespace CyriFen.NDevice.NPrinter
+Namespace BRIGHT_Framework.NDevice.NPrinter
 Public MustInherit Class Printer
 
     Private _serialPortName As String

@@ -1,4 +1,4 @@
-Namespace CyriFen.NTools.NSystem
+Namespace BRIGHT_Framework.NTools.NSystem
 ''' <summary>
 ''' Parses "/key:value" switches into a lookup keyed by the lower-cased key.
 ''' </summary>
@@ -51,7 +51,7 @@ Public Class Argument
                 ' "/Mode:a:b" gives key "mode" and value "a:b".
                 If Not lLine.StartsWith("/") Then Continue For
                 Dim lcKey As String = lLine
-                If lcKey.Contains(":") Then lcKey = lcKey.Substring(1, lcKey.IndexOf(":") - 1)
+                lcKey = If(lcKey.Contains(":"), lcKey.Substring(1, lcKey.IndexOf(":") - 1), lcKey.Substring(1))
                 lcKey = lcKey?.ToLower
                 Dim lcValue As String = Nothing
                 If lLine.Contains(":") Then lcValue = lLine.Substring(lLine.IndexOf(":") + 1)

@@ -5,15 +5,15 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Drawing.Imaging
 
-Imports CyriFen.NImages
-Imports CyriFen.NWindows.NForms
-Imports CyriFen.NWindows.NTools
-Imports CyriFen.NWindows.NBasic.NEvent
+Imports BRIGHT_Framework.NImages
+Imports BRIGHT_Framework.NWindows.NForms
+Imports BRIGHT_Framework.NWindows.NTools
+Imports BRIGHT_Framework.NWindows.NBasic.NEvent
 
 Imports CyleVo
 Imports ValteVio
 
-Namespace CyriFen.NWindows.NControls
+Namespace BRIGHT_Framework.NWindows.NControls
     Public Partial Class Button
         Inherits Control
 
@@ -206,7 +206,7 @@ Namespace CyriFen.NWindows.NControls
                     RaiseEvent Click(Me, Nothing)
                 Catch vException As Exception
                     If TypeOf Me.pForm Is NForms.Form Then
-                        CType(Me.pForm, NForms.Form).mMessage(CyriFen.NWindows.NForms.NTemplates.Message.EMode.FAILED, Language.GENERAL_UNKNOWNEXCPETION, -1, False)
+                        CType(Me.pForm, NForms.Form).mMessage(BRIGHT_Framework.NWindows.NForms.NTemplates.Message.EMode.FAILED, Language.GENERAL_UNKNOWNEXCPETION, -1, False)
                     Else
                         MsgBox(Language.GENERAL_UNKNOWNEXCPETION, MsgBoxStyle.Critical)
                     End If
@@ -249,7 +249,7 @@ Namespace CyriFen.NWindows.NControls
         ''' after the text height when text is set, then centres it in the remaining room.
         ''' </summary>
         Private Sub mDrawImage(ByVal iGraphics As Graphics)
-            Dim vImage As Image
+            Dim vImage As System.Drawing.Image
 
             vImage = Images.mGet(Me._image)
             If vImage Is Nothing Then

@@ -3,7 +3,7 @@ Imports System.Drawing
 
 Imports System.Windows.Forms
 
-Namespace CyriFen.NWindows.NControls
+Namespace BRIGHT_Framework.NWindows.NControls
 Partial Public Class Checkbox
     Inherits Control
 

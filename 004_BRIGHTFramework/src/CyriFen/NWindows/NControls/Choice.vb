@@ -1,6 +1,6 @@
-Imports CyriFen.NWindows.NControls.NChoice
+Imports BRIGHT_Framework.NWindows.NControls.NChoice
 
-Namespace CyriFen.NWindows.NControls
+Namespace BRIGHT_Framework.NWindows.NControls
 
   ''' <summary>
   ''' Selection field that accepts a typed hotkey or a pick from the overview form, shows the chosen
@@ -238,13 +238,13 @@ Namespace CyriFen.NWindows.NControls
       _txtField.TabStop = False
       Controls.Add(_txtField)
       _ibnOverview = New Button
-      _ibnOverview.pImage = CyriFen.NImages.Images.EImages.LIST
+      _ibnOverview.pImage = BRIGHT_Framework.NImages.Images.EImages.LIST
       _ibnOverview.pBorderEnabled = False
       _ibnOverview.pShadowEnabled = False
       _ibnOverview.TabStop = False
       Controls.Add(_ibnOverview)
       _ibnClear = New Button
-      _ibnClear.pImage = CyriFen.NImages.Images.EImages.CROSS
+      _ibnClear.pImage = BRIGHT_Framework.NImages.Images.EImages.CROSS
       _ibnClear.pBorderEnabled = False
       _ibnClear.pShadowEnabled = False
       _ibnClear.TabStop = False

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Namespace CyriFen.NWindows.NControls
+Namespace BRIGHT_Framework.NWindows.NControls
     Partial Class Image
         Inherits Control
 

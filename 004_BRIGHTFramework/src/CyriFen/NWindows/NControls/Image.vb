@@ -1,8 +1,8 @@
 Imports System.ComponentModel
 Imports System.Drawing.Imaging
-Imports CyriFen.NImages
+Imports BRIGHT_Framework.NImages
 
-Namespace CyriFen.NWindows.NControls
+Namespace BRIGHT_Framework.NWindows.NControls
     Public Class Image
 
         <System.Diagnostics.DebuggerNonUserCode()> _

@@ -1,6 +1,6 @@
 Imports CyleVo
-Imports CyriFen.NWindows.NControls.NKeyboard
-Namespace CyriFen.NWindows.NControls
+Imports BRIGHT_Framework.NWindows.NControls.NKeyboard
+Namespace BRIGHT_Framework.NWindows.NControls
 
 
 ''' <summary>
@@ -118,7 +118,7 @@ Public Class Keyboard
             End If
             lResult = INSTANCE
         Catch e As Exception
-            Log.mWrite(NEnums.EState.Err, e)
+            Log.mWrite(NEnums.EState.FAILED, e)
         End Try
         Return lResult
     End Function

@@ -1,7 +1,7 @@
-Imports CyriFen.NWindows.NControls
-Imports CyriFen.BS_Tools
+Imports BRIGHT_Framework.NWindows.NControls
+Imports BRIGHT_Framework.BS_Tools
 Imports CyleVo
-Namespace CyriFen.NWindows.NForms
+Namespace BRIGHT_Framework.NWindows.NForms
 Partial Public Class Form
     Private _previous As Form
     Private _headerVisible As Boolean
@@ -35,7 +35,7 @@ Partial Public Class Form
             If _isInitialized Then Exit Sub
             Me.mOnInit()
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
             MsgBox("Failed onload event: " & ex.ToString, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical)
         End Try
 
@@ -114,7 +114,7 @@ Partial Public Class Form
         Catch ex As ObjectDisposedException
             ' do not handle this exception
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
             ' A message is not shown from a form that is already disposed.
             If Not Me.IsDisposed Then Me.mMessage(NTemplates.Message.EMode.FAILED, "Failed OnPaint form '" & Me.Name & "'.")
         End Try
@@ -142,7 +142,7 @@ Partial Public Class Form
             If Not Me.pIsDialog Then Handler.mExit()
             MyBase.OnClosed(e)
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
             Me.mMessage(NTemplates.Message.EMode.FAILED, "Failed OnClosed form '" & Me.Name & "'.")
         End Try
     End Sub
@@ -225,7 +225,7 @@ Partial Public Class Form
             lResult = lForm.mTurnOn(Me)
             Handler.DoEvents()
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
         Return lResult
     End Function
@@ -244,7 +244,7 @@ Partial Public Class Form
             Me.BringToFront()
             Me.Focus()
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
         Return lResult
     End Function
@@ -278,7 +278,7 @@ Partial Public Class Form
             Handler.DoEvents()
             lResult = lForm.pResult
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
         Return lResult
     End Function
@@ -302,7 +302,7 @@ Partial Public Class Form
             Handler.DoEvents()
             lResult = lForm.pResult
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
         Return lResult
     End Function
@@ -322,7 +322,7 @@ Partial Public Class Form
                 Me.mGoTo(lForm)
             End If
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
             MsgBox("Failed goging to form '" & GetType(GForm).FullName & "'.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical)
         End Try
         Return CType(lForm, GForm)
@@ -354,7 +354,7 @@ Partial Public Class Form
             End If
             Handler.DoEvents()
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
             Me.mMessage(NTemplates.Message.EMode.FAILED, "Failed goging to form '" & iForm.Name & "'.")
         End Try
     End Sub
@@ -373,7 +373,7 @@ Partial Public Class Form
             Me.mOnLoad(iPrevious)
             lResult = True
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
             Me.mMessage(NTemplates.Message.EMode.FAILED, "Failed showing form '" & iPrevious.Name & "'.")
         End Try
         Return lResult
@@ -387,7 +387,7 @@ Partial Public Class Form
         Try
             Me.mOnUnload(iNext)
         Catch ex As Exception
-            CyleVo.Log.mWrite(NEnums.EState.Fatal, ex)
+            CyleVo.Log.mWrite(NEnums.EState.FAILED, ex)
             Me.mMessage(NTemplates.Message.EMode.FAILED, "Failed hiding form '" & iNext.Name & "'.")
         End Try
     End Sub

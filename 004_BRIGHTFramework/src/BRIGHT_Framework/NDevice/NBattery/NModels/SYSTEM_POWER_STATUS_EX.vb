@@ -4,6 +4,7 @@ Namespace BRIGHT_Framework.NDevice.NBattery.NModels
 ''' corrupts what is read. Not CLS compliant because of the UInt32 fields.
 ''' </summary>
 <CLSCompliant(False)> _
+<Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential)> _
 Public Class SYSTEM_POWER_STATUS_EX
 	' Components of the SYSTEM_POWER_STATUS_EX structure.
     Public ACLineStatus As Byte

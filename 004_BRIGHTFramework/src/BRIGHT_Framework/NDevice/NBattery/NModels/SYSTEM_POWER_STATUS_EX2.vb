@@ -5,6 +5,7 @@ Namespace BRIGHT_Framework.NDevice.NBattery.NModels
 ''' in Manager.
 ''' </summary>
 <CLSCompliant(False)> _
+<Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential)> _
 Public Class SYSTEM_POWER_STATUS_EX2
 	' Specs of the SYSTEM_POWER_STATUS_EX structure
 	' plus extensions for Windows Mobile 5.0 and later.

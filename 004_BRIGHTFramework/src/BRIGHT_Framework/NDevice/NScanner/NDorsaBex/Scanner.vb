@@ -29,7 +29,7 @@ Namespace BRIGHT_Framework.NDevice.NScanner.NDorsaBex
 				mInitTest()
 
 			Catch lEx As Exception
-				NLog.Log.mWrite(NLog.NEnums.EState.ERROR, lEx)
+				NLog.Log.mWrite(NLog.NEnums.EState.FAILED, lEx)
 				Throw lEx
 			End Try
 		End Sub
@@ -191,7 +191,7 @@ Namespace BRIGHT_Framework.NDevice.NScanner.NDorsaBex
 				mInitTest()
 
 			Catch lEx As Exception
-				NLog.Log.mWrite(NLog.NEnums.EState.ERROR, lEx)
+				NLog.Log.mWrite(NLog.NEnums.EState.FAILED, lEx)
 				Throw lEx
 			End Try
 		End Sub

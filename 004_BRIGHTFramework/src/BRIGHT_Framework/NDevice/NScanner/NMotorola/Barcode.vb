@@ -16,7 +16,7 @@ Namespace BRIGHT_Framework.NDevice.NScanner.NMotorola
 				mInitTest()
 
 			Catch lEx As Exception
-				NLog.Log.mWrite(NLog.NEnums.EState.ERROR, lEx)
+				NLog.Log.mWrite(NLog.NEnums.EState.FAILED, lEx)
 				Throw lEx
 			End Try
 		End Sub
@@ -67,7 +67,7 @@ Namespace BRIGHT_Framework.NDevice.NScanner.NMotorola
 				GC.SuppressFinalize(Me)
 
 			Catch lEx As Exception
-				NLog.Log.mWrite(NLog.NEnums.EState.ERROR, lEx)
+				NLog.Log.mWrite(NLog.NEnums.EState.FAILED, lEx)
 			End Try
 		End Sub
 

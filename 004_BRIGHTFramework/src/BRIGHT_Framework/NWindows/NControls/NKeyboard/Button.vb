@@ -23,6 +23,13 @@ Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
         Private _textNumericCaps As String
         Private _isChar As Boolean = True
 
+        ''' <summary>
+        ''' A key takes no focus, so the text box it types into keeps it (Mono focuses a clicked
+        ''' control that can be selected).
+        ''' </summary>
+        Public Sub New()
+            SetStyle(ControlStyles.Selectable, False)
+        End Sub
 
         'Methods
         Protected Sub hOnMouseDown() Handles Me.MouseDown

@@ -15,6 +15,22 @@ Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
 
         Public Shared Sub FillRoundedRectangle(ByVal graphics As Graphics, ByVal border As Color, ByVal background As Color, ByVal rectangle As Rectangle, ByVal iDiameter As Integer)
 
+            ' Mono has no gdi32: there the same rounded key, right and bottom again taken as
+            ' coordinates, is filled and outlined with System.Drawing.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Using lPath As New Drawing2D.GraphicsPath, lBrush As New SolidBrush(background)
+                    Dim lRight As Integer = rectangle.Width - iDiameter - 1, lBottom As Integer = rectangle.Height - iDiameter - 1
+                    lPath.AddArc(rectangle.Left, rectangle.Top, iDiameter, iDiameter, 180, 90)
+                    lPath.AddArc(lRight, rectangle.Top, iDiameter, iDiameter, 270, 90)
+                    lPath.AddArc(lRight, lBottom, iDiameter, iDiameter, 0, 90)
+                    lPath.AddArc(rectangle.Left, lBottom, iDiameter, iDiameter, 90, 90)
+                    lPath.CloseFigure()
+                    graphics.FillPath(lBrush, lPath)
+                    graphics.DrawPath(Pens.Black, lPath)
+                End Using
+                Return
+            End If
+
             Dim ref As UInteger = GetColorRef(background)
             Dim ref1 As UInteger = GetColorRef(border)
             ' The HDC is released in Finally so the Graphics can be used again even if a native

@@ -36,7 +36,7 @@ Namespace BRIGHT_Framework.NWindows.NForms.NTemplates
             Me.InitializeComponent()
         End Sub
 
-        Protected Overrides Sub mOnLoad(ByVal iPrevious As System.Windows.Forms.Form)
+        Protected Overrides Sub mOnLoad(ByVal iPrevious As Form)
             Me._previous = iPrevious
 
             Me.mLoadBounds()
@@ -197,7 +197,7 @@ Namespace BRIGHT_Framework.NWindows.NForms.NTemplates
             If Me._timeout <> -1 Then
                 ' The timer fires once, _timeout milliseconds after load; a period of -1 stops it
                 ' from repeating, and 0 closes at once.
-                Me._timeoutcloseTimer = New Threading.Timer(AddressOf hTimeoutClose, Nothing, Me._timeout, -1)
+                Me._timeoutcloseTimer = New Threading.Timer(New Threading.TimerCallback(AddressOf hTimeoutClose), Nothing, Me._timeout, -1)
             End If
         End Sub
 

@@ -68,7 +68,7 @@ Namespace BRIGHT_Framework.NWindows.NForms.NTemplates
             Catch Ex As System.Threading.ThreadAbortException
 
             Catch Ex As Exception
-                Log.mWrite(EState.euError, Ex)
+                Log.mWrite(EState.FAILED, Ex)
 
                 MsgBox("Failed loading state screen", MsgBoxStyle.Critical)
             End Try
@@ -103,7 +103,7 @@ Namespace BRIGHT_Framework.NWindows.NForms.NTemplates
                     End If
                 End If
             Catch Ex As Exception
-                Log.mWrite(EState.euError, Ex)
+                Log.mWrite(EState.FAILED, Ex)
 
                 MsgBox("Failed loading state screen", MsgBoxStyle.Critical)
             End Try

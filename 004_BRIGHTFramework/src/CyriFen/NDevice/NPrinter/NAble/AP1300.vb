@@ -1,6 +1,6 @@
-Imports CyriFen.NWindows.NForms
+Imports BRIGHT_Framework.NWindows.NForms
 
-Namespace CyriFen.NDevice.NPrinter.NAble
+Namespace BRIGHT_Framework.NDevice.NPrinter.NAble
 
 Public Class AP1300
     Inherits Printer

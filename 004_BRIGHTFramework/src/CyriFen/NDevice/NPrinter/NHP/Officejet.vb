@@ -1,6 +1,6 @@
 Imports System.IO
 
-Namespace CyriFen.NDevice.NPrinter.NHP
+Namespace BRIGHT_Framework.NDevice.NPrinter.NHP
 
 Public Class Officejet100Mobile
     Inherits Printer

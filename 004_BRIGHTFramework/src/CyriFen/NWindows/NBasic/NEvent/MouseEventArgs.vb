@@ -2,7 +2,7 @@ Imports System
 Imports System.Windows.Forms
 Imports System.Drawing
 
-Namespace CyriFen.NWindows.NBasic.NEvent
+Namespace BRIGHT_Framework.NWindows.NBasic.NEvent
     Public Class MouseEventArgs
         Inherits System.Windows.Forms.MouseEventArgs
 

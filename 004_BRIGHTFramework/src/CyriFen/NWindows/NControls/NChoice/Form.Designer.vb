@@ -1,6 +1,6 @@
-Imports CyriFen.NWindows.NControls
+Imports BRIGHT_Framework.NWindows.NControls
 
-Namespace CyriFen.NWindows.NControls.NChoice
+Namespace BRIGHT_Framework.NWindows.NControls.NChoice
   <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
   Partial Class Form : Inherits NForms.NTemplates.Base
 
@@ -22,9 +22,9 @@ Namespace CyriFen.NWindows.NControls.NChoice
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
       Me.components = New System.ComponentModel.Container
-      Me.wDgrOverview = New CyriFen.NWindows.NControls.Grid
-      Me.wBtnCancel = New CyriFen.NWindows.NControls.Button(Me.components)
-      Me.wBtnSelect = New CyriFen.NWindows.NControls.Button(Me.components)
+      Me.wDgrOverview = New BRIGHT_Framework.NWindows.NControls.Grid
+      Me.wBtnCancel = New BRIGHT_Framework.NWindows.NControls.Button(Me.components)
+      Me.wBtnSelect = New BRIGHT_Framework.NWindows.NControls.Button(Me.components)
       CType(Me.wDgrOverview, System.ComponentModel.ISupportInitialize).BeginInit()
       Me.SuspendLayout()
       '
@@ -42,7 +42,7 @@ Namespace CyriFen.NWindows.NControls.NChoice
       Me.wBtnCancel.Location = New System.Drawing.Point(3, 257)
       Me.wBtnCancel.Name = "wBtnCancel"
       Me.wBtnCancel.pBorderEnabled = True
-      Me.wBtnCancel.pImage = CyriFen.NImages.Images.EImages.CROSS
+      Me.wBtnCancel.pImage = BRIGHT_Framework.NImages.Images.EImages.CROSS
       Me.wBtnCancel.pShadowEnabled = True
       Me.wBtnCancel.pText = Nothing
       Me.wBtnCancel.Size = New System.Drawing.Size(40, 40)
@@ -54,7 +54,7 @@ Namespace CyriFen.NWindows.NControls.NChoice
       Me.wBtnSelect.Location = New System.Drawing.Point(199, 257)
       Me.wBtnSelect.Name = "wBtnSelect"
       Me.wBtnSelect.pBorderEnabled = True
-      Me.wBtnSelect.pImage = CyriFen.NImages.Images.EImages.CHECK
+      Me.wBtnSelect.pImage = BRIGHT_Framework.NImages.Images.EImages.CHECK
       Me.wBtnSelect.pShadowEnabled = True
       Me.wBtnSelect.pText = Nothing
       Me.wBtnSelect.Size = New System.Drawing.Size(40, 40)

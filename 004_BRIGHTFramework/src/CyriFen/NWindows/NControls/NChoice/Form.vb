@@ -1,6 +1,6 @@
-Imports CyriFen.NWindows.NControls
-Imports CyriFen.NWindows.NControls.NChoice
-Namespace CyriFen.NWindows.NControls.NChoice
+Imports BRIGHT_Framework.NWindows.NControls
+Imports BRIGHT_Framework.NWindows.NControls.NChoice
+Namespace BRIGHT_Framework.NWindows.NControls.NChoice
   ''' <summary>
   ''' Full-screen overview grid for a Choice. pChoice must be set before the form loads.
   ''' </summary>

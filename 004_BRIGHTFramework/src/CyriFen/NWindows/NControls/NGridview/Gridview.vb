@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Namespace CyriFen.NWindows.NControls.NGridview
+Namespace BRIGHT_Framework.NWindows.NControls.NGridview
 ''' <summary>
 ''' Panel that renders its data source as rows through a single NRender.Table child and tracks one
 ''' selected item.
@@ -14,7 +14,7 @@ Public Class Gridview
     ''' <summary>
     ''' Default row height is 40 pixels.
     ''' </summary>
-    Private _rowHeight As New CyriFen.NControls.NBase.NModels.Unit(CyriFen.NControls.NBase.NEnums.EUnitType.PIXEL, 40)
+    Private _rowHeight As New BRIGHT_Framework.NControls.NBase.NModels.Unit(BRIGHT_Framework.NControls.NBase.NEnums.EUnitType.PIXEL, 40)
     Private _selected As Object
     Private WithEvents _table As NRender.Table
     Private _lastClick As Date
@@ -56,7 +56,7 @@ Public Class Gridview
             mInitTable()
             MyBase.OnResize(eventargs)
         Catch ex As Exception
-            CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILURE_ACTION, ex)
+            CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
         End Try
     End Sub
     ''' <summary>Try initialize table if changes detected</summary>
@@ -67,7 +67,7 @@ Public Class Gridview
             mInitTable()
             MyBase.OnPaint(iEventArgs)
         Catch ex As Exception
-            CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILURE_ACTION, ex)
+            CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
         End Try
     End Sub
 #End Region
@@ -119,7 +119,7 @@ Public Class Gridview
             'Refresh
             Refresh()
         Catch ex As Exception
-            CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILURE_ACTION, ex)
+            CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
         End Try
     End Sub
     ''' <summary>Goto previous</summary>
@@ -203,18 +203,18 @@ Public Class Gridview
             'Apply orders
             For Each field As NModels.Column In fieldsArray
                 'Switch direction
-                If field.pRecordOrderByDirection = CyriFen.NControls.NBase.NEnums.EOrderDirection.DESCENDING Then
+                If field.pRecordOrderByDirection = BRIGHT_Framework.NControls.NBase.NEnums.EOrderDirection.DESCENDING Then
                     'Order
                     _dataSource = _dataSource.Cast(Of Object)().OrderByDescending(Function(q) field.mGetRecordOrderBy(q)).Select(Function(q) q).ToList()
 
                     'Update stack
-                    _stackDataSource = CyriFen.NTools.NApplication.Stack.mGetStack()
+                    _stackDataSource = BRIGHT_Framework.NTools.NApplication.Stack.mGetStack()
                 Else
                     'Order
                     _dataSource = _dataSource.Cast(Of Object)().OrderBy(Function(q) field.mGetRecordOrderBy(q)).Select(Function(q) q).ToList()
 
                     'Update stack
-                    _stackDataSource = CyriFen.NTools.NApplication.Stack.mGetStack()
+                    _stackDataSource = BRIGHT_Framework.NTools.NApplication.Stack.mGetStack()
                 End If
             Next
 
@@ -266,7 +266,7 @@ Public Class Gridview
         _dataSource = iValue
 
         'Update stack
-        _stackDataSource = CyriFen.NTools.NApplication.Stack.mGetStack()
+        _stackDataSource = BRIGHT_Framework.NTools.NApplication.Stack.mGetStack()
 
         'Selected is null
         If _selected IsNot Nothing Then
@@ -316,7 +316,7 @@ Public Class Gridview
             ' raises no nested event. The event fires before the redraw below.
             If _selectedRunning = False Then
                 'Get form
-                Dim iForm As CyriFen.NWindows.NForms.Form = mGetForm()
+                Dim iForm As BRIGHT_Framework.NWindows.NForms.Form = mGetForm()
 
                 'Set
                 _selectedRunning = True
@@ -326,7 +326,7 @@ Public Class Gridview
                     'Launch event
                     RaiseEvent eSelected(Me, New EventArgs)
                 Catch ex As Exception
-                    CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILURE_ACTION, ex)
+                    CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
                 End Try
 
                 'Set
@@ -392,11 +392,11 @@ Public Class Gridview
             _columns = value
         End Set
     End Property
-    Public Property pRowHeight As CyriFen.NControls.NBase.NModels.Unit
+    Public Property pRowHeight As BRIGHT_Framework.NControls.NBase.NModels.Unit
         Get
             Return _rowHeight
         End Get
-        Set(value As CyriFen.NControls.NBase.NModels.Unit)
+        Set(value As BRIGHT_Framework.NControls.NBase.NModels.Unit)
             'Set
             _rowHeight = value
         End Set

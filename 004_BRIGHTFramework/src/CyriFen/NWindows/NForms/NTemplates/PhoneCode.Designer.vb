@@ -1,7 +1,7 @@
-Namespace CyriFen.NWindows.NForms.NTemplates
+Namespace BRIGHT_Framework.NWindows.NForms.NTemplates
 
 Partial Class PhoneCode
-    Inherits CyriFen.NWindows.NForms.NTemplates.Base
+    Inherits BRIGHT_Framework.NWindows.NForms.NTemplates.Base
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -19,17 +19,17 @@ Partial Class PhoneCode
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
-        Me.wPnlNavigation = New CyriFen.NWindows.NControls.Panel
-        Me.wBtnCancel = New CyriFen.NWindows.NControls.Button(Me.components)
-        Me.wBtnCheck = New CyriFen.NWindows.NControls.Button(Me.components)
-        Me.wPnlTop = New CyriFen.NWindows.NControls.Panel
+        Me.wPnlNavigation = New BRIGHT_Framework.NWindows.NControls.Panel
+        Me.wBtnCancel = New BRIGHT_Framework.NWindows.NControls.Button(Me.components)
+        Me.wBtnCheck = New BRIGHT_Framework.NWindows.NControls.Button(Me.components)
+        Me.wPnlTop = New BRIGHT_Framework.NWindows.NControls.Panel
         Me.wLblContact = New System.Windows.Forms.Label
-        Me.wPnlFirstCode = New CyriFen.NWindows.NControls.Panel
-        Me.wPhcFirstCode = New CyriFen.NWindows.NControls.Phonecode
-        Me.wLblFirstCode = New CyriFen.NWindows.NControls.Label
-        Me.wPnlSecondCode = New CyriFen.NWindows.NControls.Panel
-        Me.wPhcSecondCode = New CyriFen.NWindows.NControls.Phonecode
-        Me.wLblSecondCode = New CyriFen.NWindows.NControls.Label
+        Me.wPnlFirstCode = New BRIGHT_Framework.NWindows.NControls.Panel
+        Me.wPhcFirstCode = New BRIGHT_Framework.NWindows.NControls.Phonecode
+        Me.wLblFirstCode = New BRIGHT_Framework.NWindows.NControls.Label
+        Me.wPnlSecondCode = New BRIGHT_Framework.NWindows.NControls.Panel
+        Me.wPhcSecondCode = New BRIGHT_Framework.NWindows.NControls.Phonecode
+        Me.wLblSecondCode = New BRIGHT_Framework.NWindows.NControls.Label
         Me.wPnlNavigation.SuspendLayout()
         Me.wPnlTop.SuspendLayout()
         Me.wPnlFirstCode.SuspendLayout()
@@ -66,7 +66,7 @@ Partial Class PhoneCode
         Me.wBtnCancel.pBorderEnabled = True
         Me.wBtnCancel.pEnableWait = False
         Me.wBtnCancel.pHasFocus = False
-        Me.wBtnCancel.pImage = CyriFen.NImages.Images.EImages.CROSS
+        Me.wBtnCancel.pImage = BRIGHT_Framework.NImages.Images.EImages.CROSS
         Me.wBtnCancel.pIsDefault = False
         Me.wBtnCancel.pPadding = 5
         Me.wBtnCancel.pShadowEnabled = True
@@ -85,7 +85,7 @@ Partial Class PhoneCode
         Me.wBtnCheck.pBorderEnabled = True
         Me.wBtnCheck.pEnableWait = False
         Me.wBtnCheck.pHasFocus = False
-        Me.wBtnCheck.pImage = CyriFen.NImages.Images.EImages.CHECK
+        Me.wBtnCheck.pImage = BRIGHT_Framework.NImages.Images.EImages.CHECK
         Me.wBtnCheck.pIsDefault = False
         Me.wBtnCheck.pPadding = 5
         Me.wBtnCheck.pShadowEnabled = True

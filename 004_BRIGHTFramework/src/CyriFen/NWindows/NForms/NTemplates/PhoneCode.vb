@@ -3,16 +3,16 @@ Option Strict On
 
 #Region " Imports "
 
-Imports CyriFen.NCommon
+Imports BRIGHT_Framework.NCommon
 
-Imports CyriFen.NWindows.NForms
-Imports CyriFen.NWindows.NControls
+Imports BRIGHT_Framework.NWindows.NForms
+Imports BRIGHT_Framework.NWindows.NControls
 
 Imports ValteVio
 
 #End Region
 
-Namespace CyriFen.NWindows.NForms.NTemplates
+Namespace BRIGHT_Framework.NWindows.NForms.NTemplates
 ''' <summary>
 ''' Two-step licence unlock: show a code to read out, then accept the code given back by phone.
 ''' </summary>
@@ -45,7 +45,7 @@ Public Class PhoneCode
 
 #Region " On "
 
-    Protected Overrides Sub mOnLoad(ByVal iPrevious As System.Windows.Forms.Form)
+    Protected Overrides Sub mOnLoad(ByVal iPrevious As Form)
         ' Must be set before mLoadBounds, which reads it. A Nothing iPrevious throws at the Bounds
         ' copy, outside the Try.
         _previous = iPrevious
@@ -71,10 +71,12 @@ Public Class PhoneCode
         Else
             ' Start changing licence with the new phone code
             If LicencePhoneCode.mSetNewCode(wPhcSecondCode.pCode) Then
+                _result = EResult.CHANGED
                 mMessage(Message.EMode.OK, Language.BRIGHT_LICENCE_SETPHONECODE_OK, 2000, True)
                 Me.Close()
             Else
                 ' On failure the form stays on step two, so the code can be typed again.
+                _result = EResult.NOKEY
                 mMessage(Message.EMode.FAILED, Language.BRIGHT_LICENCE_SETPHONECODE_FAILED, -1, False)
             End If
         End If
@@ -129,6 +131,7 @@ Public Class PhoneCode
     Private Sub mLoadPhoneCode()
         ' Start every time with the first step and default values for the phoneCodeParts
         _step = ESTEP.GETPHONECODE
+        _result = EResult.NOCHANGE
         ' Clear both codes so a reopened screen never shows codes from an earlier visit.
         Me.wPhcFirstCode.pCode = Nothing
         Me.wPhcSecondCode.pCode = Nothing

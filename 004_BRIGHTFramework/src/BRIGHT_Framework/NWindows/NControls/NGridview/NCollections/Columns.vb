@@ -20,7 +20,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NCollections
         ''' </summary>
         Public Shadows Sub Add(iColumn As NModels.Column)
             ' Overwritten on every Add, so pStackAdd only holds the call stack of the latest add.
-            _stackAdd = NTools.NApplication.Stack.mGetStack()
+            _stackAdd = BRIGHT_Framework.NTools.NApplication.Stack.mGetStack()
 
             ' A Nothing column is still appended, just without the back-link.
             If iColumn IsNot Nothing Then

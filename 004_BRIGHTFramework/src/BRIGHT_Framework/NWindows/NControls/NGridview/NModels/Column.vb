@@ -254,7 +254,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NModels
             Catch lException As Exception
                 ' The caller gets Nothing, or the path result, instead of an exception. A bad
                 ' member name only shows up in the log.
-                CyleVo.Log.mWrite(CyleVo.NEnums.EState.ERROR, lException)
+                CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, lException)
             End Try
 
             Return lValue

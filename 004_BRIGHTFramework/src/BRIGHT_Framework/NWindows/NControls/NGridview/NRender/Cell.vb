@@ -109,7 +109,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                     iGrahpics.DrawString(_paintTextValue, _paintTextFont, _paintTextBrush, _paintTextPosition.X, _paintTextPosition.Y)
                 End If
             Catch lException As Exception
-                CyleVo.Log.mWrite(CyleVo.NEnums.EState.ERROR, lException)
+                CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, lException)
             End Try
         End Sub
 
@@ -252,7 +252,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                     End Using
                 End If
             Catch lException As Exception
-                CyleVo.Log.mWrite(CyleVo.NEnums.EState.ERROR, lException)
+                CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, lException)
             End Try
         End Sub
 

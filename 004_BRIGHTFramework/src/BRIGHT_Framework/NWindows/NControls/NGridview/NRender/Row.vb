@@ -194,7 +194,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                     ' The record colour is chosen again on every paint, so a change of selection
                     ' shows without rebuilding the row. Here the match is by reference. A header
                     ' row keeps whatever pBackgroundColor holds.
-                    If (_table.pGridview.pRecord(True) IsNot _object) Then
+                    If (_table.pGridview.pSelected(True) IsNot _object) Then
                         _backgroundColor = System.Drawing.Color.FromArgb(255, 255, 255)
                     Else
                         _backgroundColor = System.Drawing.Color.FromArgb(93, 176, 249)
@@ -211,7 +211,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
 
                     Dim lSolidBrush As New System.Drawing.SolidBrush(System.Drawing.Color.LightGray())
                     ' Black is used when the empty record is itself the selected one.
-                    If (_table.pGridview.pRecord(True) Is _object) Then lSolidBrush = New System.Drawing.SolidBrush(System.Drawing.Color.Black())
+                    If (_table.pGridview.pSelected(True) Is _object) Then lSolidBrush = New System.Drawing.SolidBrush(System.Drawing.Color.Black())
 
                     ' Characters are removed from the end until the text fits the row width. The
                     ' leading space keeps the text off the left edge.
@@ -230,7 +230,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                     lCell.mPaint(iGrahpics)
                 Next
             Catch lException As Exception
-                CyleVo.Log.mWrite(CyleVo.NEnums.EState.ERROR, lException)
+                CyleVo.Log.mWrite(CyleVo.NEnums.EState.FAILED, lException)
             End Try
         End Sub
 
@@ -297,7 +297,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                 Case NEnums.ERowType.HEADER
                     _fontColor = System.Drawing.Color.White
                 Case NEnums.ERowType.RECORD
-                    If (_table.pGridview.pRecord(True) Is Nothing) OrElse (Not _table.pGridview.pRecord(True).Equals(Me._object)) Then
+                    If (_table.pGridview.pSelected(True) Is Nothing) OrElse (Not _table.pGridview.pSelected(True).Equals(Me._object)) Then
                         _backgroundColor = System.Drawing.Color.FromArgb(255, 255, 255)
                     Else
                         _backgroundColor = System.Drawing.Color.FromArgb(93, 176, 249)

@@ -268,7 +268,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                 ' header, content and footer are still laid out. The filter uses VB string
                 ' equality, so Nothing and an empty string count as equal; the data source and
                 ' selected item are compared by reference.
-                If Me._lastWidth = Me.Width AndAlso Me._lastHeight = Me.Height AndAlso Object.ReferenceEquals(Me._lastDataSource, Me._gridview.pDataSource) AndAlso Me._lastFilter = Me._gridview.pFilter AndAlso Me._lastSelected Is Me._gridview.Item(True) AndAlso Me._lastPage = Me._pageCurrent Then Exit Try
+                If Me._lastWidth = Me.Width AndAlso Me._lastHeight = Me.Height AndAlso Object.ReferenceEquals(Me._lastDataSource, Me._gridview.pDataSource) AndAlso Me._lastFilter = Me._gridview.pFilter AndAlso Me._lastSelected Is Me._gridview.pSelected(True) AndAlso Me._lastPage = Me._pageCurrent Then Exit Try
 
                 ' Only a change of size, data source reference or filter resets the page to 0. A
                 ' new selection or a page change alone keeps the current page.
@@ -291,11 +291,11 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                 Me._lastHeight = Me.Height
                 Me._lastDataSource = Me._gridview.pDataSource
                 Me._lastFilter = Me._gridview.pFilter
-                Me._lastSelected = Me._gridview.Item(True)
+                Me._lastSelected = Me._gridview.pSelected(True)
                 Me._lastPage = Me._pageCurrent
 
             Catch ex As Exception
-                Log.mWrite(CyleVo.NEnums.EState.FAIL, ex)
+                Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
             End Try
 
             ' These run on every call, even when the snapshot matched or the comparison threw.
@@ -361,7 +361,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                 End If
                 RaiseEvent eClick(iSender, lMouseEventArgs)
             Catch ex As Exception
-                Log.mWrite(CyleVo.NEnums.EState.FAIL, ex)
+                Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
             End Try
             Return
         End Sub
@@ -564,7 +564,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                     Me._contentHolder.AutoScrollPosition = lPoint
                 End If
             Catch ex As Exception
-                Log.mWrite(CyleVo.NEnums.EState.FAIL, ex)
+                Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
             End Try
         End Sub
 
@@ -624,7 +624,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                 Me._lastDataSource = Nothing
                 Me._lastSelected = Nothing
             Catch ex As Exception
-                Log.mWrite(CyleVo.NEnums.EState.FAIL, ex)
+                Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
             End Try
             ' Runs even when the cleanup above throws, since the Catch only logs.
             MyBase.Dispose(disposing)

@@ -1,8 +1,8 @@
 Imports CyleVo
-Imports CyriFen.NWindows.NForms.NTemplates
+Imports BRIGHT_Framework.NWindows.NForms.NTemplates
 Imports PsionTeklogix.Keyboard
 Imports Agrident
-Namespace CyriFen.NDevice.NScanner.NAgrident.NAir200
+Namespace BRIGHT_Framework.NDevice.NScanner.NAgrident.NAir200
 Public Class RFID : Inherits Scanner
 #Region " Variables "
     Private Const TRIGGER_NAME As String = "DalnoRaRfid"
@@ -21,7 +21,7 @@ Public Class RFID : Inherits Scanner
             mInitTrigger()
             mInitTest()
         Catch ex As Exception
-            Log.mWrite(NEnums.EState.Errors, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
             mCleanup()
             Throw ex
         End Try
@@ -86,7 +86,7 @@ Public Class RFID : Inherits Scanner
             Next
             _triggerControl.RegisterForEvents(TRIGGER_NAME)
         Catch ex As Exception
-            Log.mWrite(NEnums.EState.Errors, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
     End Sub
 #End Region
@@ -104,7 +104,7 @@ Public Class RFID : Inherits Scanner
                 Try : _triggerControl.DeregisterConsumer(CStr(vConsumer)) : Catch ex As Exception : End Try
             Next
         Catch ex As Exception
-            Log.mWrite(NEnums.EState.Errors, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
     End Sub
 #End Region

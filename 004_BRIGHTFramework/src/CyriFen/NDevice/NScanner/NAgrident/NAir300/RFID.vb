@@ -1,9 +1,9 @@
 Imports CyleVo
-Imports CyriFen.NToolbox
-Imports CyriFen.NWindows.NForms.NTemplates
+Imports BRIGHT_Framework.NToolbox
+Imports BRIGHT_Framework.NWindows.NForms.NTemplates
 Imports PsionTeklogix.Keyboard
 Imports Agrident
-Namespace CyriFen.NDevice.NScanner.NAgrident.NAir300
+Namespace BRIGHT_Framework.NDevice.NScanner.NAgrident.NAir300
 Public Class RFID : Inherits Scanner
 #Region " Variables "
     Private Const TRIGGER_NAME As String = "DalnoRaRfid"
@@ -28,7 +28,7 @@ Public Class RFID : Inherits Scanner
         Try
             mInitTrigger()
         Catch ex As Exception
-            Log.mWrite(NEnums.EState.Errors, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
             mCleanup()
             Throw ex
         End Try
@@ -113,7 +113,7 @@ Public Class RFID : Inherits Scanner
                 mTriggerRegister()
             End If
         Catch ex As Exception
-            Log.mWrite(NEnums.EState.Errors, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
             mCleanup()
             Throw ex
         End Try
@@ -144,7 +144,7 @@ Public Class RFID : Inherits Scanner
             _reader = New Agrident.RFIDReader(CType(8661, Agrident.RFIDReader.ReaderModelId), CType(1, Agrident.RFIDReader.ConnectionTypes))
             Dim verr As Integer = _reader.REG_check_registry_entries_AIR300()
             If verr <> 0 Then
-                If _reader.REG_create_registry_entries_AIR300() = False Then Log.mWrite(NEnums.EState.Errors, "Kan register instellingen voor AIR300 niet aanmaken")
+                If _reader.REG_create_registry_entries_AIR300() = False Then Log.mWrite(NEnums.EState.FAILED, "Kan register instellingen voor AIR300 niet aanmaken")
             End If
 
             _reader.PortOpen = True
@@ -189,7 +189,7 @@ Public Class RFID : Inherits Scanner
 
     Private Sub mTurnScannerOffTimeout()
         If _timerOff IsNot Nothing Then _timerOff.Dispose() : _timerOff = Nothing
-        _timerOff = New Threading.Timer(AddressOf hTimerOff, Nothing, TIMEOUT_SCANNER_OFF, Threading.Timeout.Infinite)
+        _timerOff = New Threading.Timer(New Threading.TimerCallback(AddressOf hTimerOff), Nothing, TIMEOUT_SCANNER_OFF, Threading.Timeout.Infinite)
     End Sub
 #End Region
 
@@ -220,7 +220,7 @@ Public Class RFID : Inherits Scanner
             Next
             _triggerControl.RegisterForEvents(TRIGGER_NAME)
         Catch ex As Exception
-            Log.mWrite(NEnums.EState.Errors, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
     End Sub
 #End Region
@@ -238,7 +238,7 @@ Public Class RFID : Inherits Scanner
                 Try : _triggerControl.DeregisterConsumer(CStr(vConsumer)) : Catch ex As Exception : End Try
             Next
         Catch ex As Exception
-            Log.mWrite(NEnums.EState.Errors, ex)
+            Log.mWrite(NEnums.EState.FAILED, ex)
         End Try
     End Sub
 #End Region
