@@ -96,23 +96,8 @@ void keybd_event(unsigned char vk, unsigned char scan, DWORD flags, DWORD extra)
   KeySym ks = keysym(vk);
   pthread_mutex_lock(&mx);
   if (!d) d = XOpenDisplay(NULL);
-  if (d && ks != NoSymbol) {
-    KeyCode kc = XKeysymToKeycode(d, ks);
-    if (!kc) { /* no key carries it (F13-F24): give it to a spare key code */
-      int lo, hi, per;
-      XDisplayKeycodes(d, &lo, &hi);
-      KeySym *map = XGetKeyboardMapping(d, lo, hi - lo + 1, &per);
-      for (int c = hi; c >= lo && !kc; c--) {
-        int used = 0;
-        for (int j = 0; j < per; j++) used |= map[(c - lo) * per + j] != NoSymbol;
-        if (!used) {
-          XChangeKeyboardMapping(d, c, 1, &ks, 1);
-          XSync(d, False);
-          kc = c;
-        }
-      }
-      XFree(map);
-    }
+  KeyCode kc = d && ks != NoSymbol ? XKeysymToKeycode(d, ks) : 0;
+  if (kc) { /* a key the display's keyboard has */
     Window f, r, p, *c;
     int how;
     unsigned n;
@@ -127,7 +112,7 @@ void keybd_event(unsigned char vk, unsigned char scan, DWORD flags, DWORD extra)
           }
         XFree(c);
       }
-    if (kc) XTestFakeKeyEvent(d, kc, !(flags & 2), CurrentTime); /* 2 = KEYEVENTF_KEYUP */
+    XTestFakeKeyEvent(d, kc, !(flags & 2), CurrentTime); /* 2 = KEYEVENTF_KEYUP */
     XFlush(d);
   }
   pthread_mutex_unlock(&mx);

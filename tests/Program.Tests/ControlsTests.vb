@@ -1,9 +1,25 @@
 Imports System.Drawing
 Imports System.Threading
 Imports System.Windows.Forms
+Imports BRIGHT_Framework.NControls.NBase.NModels
+Imports BRIGHT_Framework.NImages
 Imports BRIGHT_Framework.NWindows
 Imports BRIGHT_Framework.NWindows.NControls
 Imports Xunit
+
+Public Class ControlsForm
+    Inherits NForms.NTemplates.Base
+End Class
+
+Public Class ControlsRecord
+    Public Property pId As Integer
+    Public Property pHotkey As String
+    Public Property pCode As String
+    Public Property pDescription As String
+    Public Sub New(ByVal iId As Integer, ByVal iHotkey As String, ByVal iDescription As String)
+        pId = iId : pHotkey = iHotkey : pCode = "C" & iId : pDescription = iDescription
+    End Sub
+End Class
 
 ''' <summary>
 ''' The controls of 004 on a form of the display, driven as a user does: mouse clicks through the
@@ -16,6 +32,8 @@ Public Class ControlsTests
     Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal iDisplay As IntPtr) As Integer
     Private Declare Function XFlush Lib "libX11.so.6" (ByVal iDisplay As IntPtr) As Integer
     Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ByVal iDisplay As IntPtr, ByVal iScreen As Integer, ByVal iX As Integer, ByVal iY As Integer, ByVal iDelay As UInteger) As Integer
+    Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal iDisplay As IntPtr, ByVal iKeysym As IntPtr) As Byte
+    Private Declare Function XTestFakeKeyEvent Lib "libXtst.so.6" (ByVal iDisplay As IntPtr, ByVal iKeycode As UInteger, ByVal iPress As Integer, ByVal iDelay As UInteger) As Integer
     Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal iDisplay As IntPtr, ByVal iButton As UInteger, ByVal iPress As Integer, ByVal iDelay As UInteger) As Integer
 
     ''' <summary>Pumps the message loop until iDone holds or 5 seconds pass.</summary>
@@ -29,20 +47,45 @@ Public Class ControlsTests
         Return False
     End Function
 
-    ''' <summary>The user presses the left mouse button on iControl at iX, iY (its centre by default), then releases it.</summary>
-    Friend Shared Sub mClick(ByVal iControl As Control, Optional ByVal iX As Integer = -1, Optional ByVal iY As Integer = -1)
-        Dim lPoint As Point = iControl.PointToScreen(New Point(If(iX < 0, iControl.Width \ 2, iX), If(iY < 0, iControl.Height \ 2, iY)))
+    ''' <summary>The user's mouse: to a screen point, then button iButton pressed (1) or released (0).</summary>
+    Friend Shared Sub mMouse(ByVal iPoint As Point, Optional ByVal iButton As UInteger = 0, Optional ByVal iPress As Integer = 0)
         Dim lDisplay As IntPtr = XOpenDisplay(IntPtr.Zero)
-        XTestFakeMotionEvent(lDisplay, -1, lPoint.X, lPoint.Y, 0)
-        XTestFakeButtonEvent(lDisplay, 1, 1, 0)
-        XTestFakeButtonEvent(lDisplay, 1, 0, 0)
+        XTestFakeMotionEvent(lDisplay, -1, iPoint.X, iPoint.Y, 0)
+        If iButton > 0 Then XTestFakeButtonEvent(lDisplay, iButton, iPress, 0)
         XFlush(lDisplay)
         XCloseDisplay(lDisplay)
     End Sub
 
-    ''' <summary>A form that covers the screen, as on the device.</summary>
-    Private Shared Function mShowForm(Of GForm As {System.Windows.Forms.Form, New})(ParamArray iControls As Control()) As GForm
-        Dim lForm As New GForm With {.StartPosition = FormStartPosition.Manual, .Bounds = Screen.PrimaryScreen.Bounds}
+    ''' <summary>The user's keys, by X keysym: a digit or letter is its character, Enter &amp;HFF0D.</summary>
+    Friend Shared Sub mKeys(ParamArray iKeysyms As Integer())
+        Dim lDisplay As IntPtr = XOpenDisplay(IntPtr.Zero)
+        For Each lKeysym As Integer In iKeysyms
+            XTestFakeKeyEvent(lDisplay, XKeysymToKeycode(lDisplay, New IntPtr(lKeysym)), 1, 0)
+            XTestFakeKeyEvent(lDisplay, XKeysymToKeycode(lDisplay, New IntPtr(lKeysym)), 0, 0)
+        Next
+        XFlush(lDisplay)
+        XCloseDisplay(lDisplay)
+    End Sub
+
+    ''' <summary>A left click on iControl at iX, iY (its centre by default).</summary>
+    Friend Shared Sub mClick(ByVal iControl As Control, Optional ByVal iX As Integer = -1, Optional ByVal iY As Integer = -1)
+        Dim lPoint As Point = iControl.PointToScreen(New Point(If(iX < 0, iControl.Width \ 2, iX), If(iY < 0, iControl.Height \ 2, iY)))
+        mMouse(lPoint, 1, 1)
+        mMouse(lPoint, 1, 0)
+    End Sub
+
+    ''' <summary>What the display shows of iControl.</summary>
+    Friend Shared Function mShot(ByVal iControl As Control) As Bitmap
+        Dim lBitmap As New Bitmap(iControl.Width, iControl.Height)
+        Using lGraphics As Graphics = Graphics.FromImage(lBitmap)
+            lGraphics.CopyFromScreen(iControl.PointToScreen(Point.Empty), Point.Empty, lBitmap.Size)
+        End Using
+        Return lBitmap
+    End Function
+
+    ''' <summary>A form without border that covers the screen, as on the device.</summary>
+    Friend Shared Function mShowForm(Of GForm As {System.Windows.Forms.Form, New})(ParamArray iControls As Control()) As GForm
+        Dim lForm As New GForm With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Bounds = Screen.PrimaryScreen.Bounds}
         lForm.Controls.AddRange(iControls)
         lForm.Show()
         Application.DoEvents()
@@ -55,14 +98,150 @@ Public Class ControlsTests
                               Dim lBox As New TextBox With {.Width = 200}
                               Dim lForm = mShowForm(Of System.Windows.Forms.Form)(lBox)
                               lBox.Focus()
-                              Keyboard.mShow(lBox, NKeyboard.EMode.ALPHA, False)
-                              Application.DoEvents()
                               Dim lKey = Function(iName As String) lForm.Controls.Find(iName, True)(0)
-                              Console.WriteLine("Q at " & lKey("wBtnQ").PointToScreen(Point.Empty).ToString() & " text=" & lKey("wBtnQ").Text)
-                              AddHandler lKey("wBtnQ").MouseDown, Sub() Console.WriteLine("down; focused=" & lBox.Focused)
-                              mClick(lKey("wBtnQ"))
-                              Assert.True(mPumpUntil(Function() lBox.Text = "q"), lBox.Text & "|" & lBox.Focused)
+                              Dim lPress = Sub(iKey As String, iText As String)
+                                               mClick(lKey(iKey))
+                                               Assert.True(mPumpUntil(Function() lBox.Text = iText), iKey & ": " & lBox.Text)
+                                           End Sub
+
+                              Keyboard.mShow(lBox, NKeyboard.EMode.ALPHA, False)
+                              lPress("wBtnQ", "q")
+                              mClick(lKey("wBtnShift"))
+                              lPress("wBtnW", "qW")
+                              mClick(lKey("wBtnShift"))
+                              mClick(lKey("wBtn123"))
+                              lPress("wBtnE", "qW3")
+                              lPress("wBtnSpacebar", "qW3 ")
+                              lPress("wBtnBackspace", "qW3")
+                              Keyboard.mHide()
+                              Assert.False(Keyboard.mInstance().Visible)
+
+                              Keyboard.mShow(lBox, NKeyboard.EMode.NUMERIC, True)
+                              lPress("wBtnR", "qW3$")
                           End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Button_PaintsGradientAndText_ClickAndEnterRaiseClickOnUiThreadBehindWait()
+        FormsTests.mRunUi(Sub()
+                              Dim lButton As New NControls.Button With {.pText = "Go", .pImage = Images.EImages.CHECK, .Bounds = New Rectangle(10, 10, 100, 60)}
+                              Dim lForm = mShowForm(Of ControlsForm)(lButton)
+                              Dim lSeen As New List(Of String)
+                              AddHandler lButton.Click, Sub() lSeen.Add(String.Format("{0}{1}", lForm.InvokeRequired, NForms.Handler.mGetForm(Of NForms.NTemplates.Wait)().Visible))
+
+                              Using lShot As Bitmap = mShot(lButton)
+                                  Assert.True(lShot.GetPixel(50, 3).R > lShot.GetPixel(50, 40).R, "gradient")
+                                  Assert.Contains(Enumerable.Range(40, 20).SelectMany(Function(x) Enumerable.Range(44, 14).Select(Function(y) lShot.GetPixel(x, y).R)), Function(r) r < 100)
+                              End Using
+
+                              mClick(lButton)
+                              Assert.True(mPumpUntil(Function() lSeen.Count = 1), "click")
+                              lButton.Focus()
+                              mKeys(&HFF0D)
+                              Assert.True(mPumpUntil(Function() lSeen.Count = 2), "enter")
+                              Assert.Equal({"FalseTrue", "FalseTrue"}, lSeen)
+                              Assert.False(NForms.Handler.mGetForm(Of NForms.NTemplates.Wait)().Visible)
+                          End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ImageLabelPanelCheckbox_ShowWhatTheyAreGiven()
+        FormsTests.mRunUi(Sub()
+                              Dim lPanel As New NControls.Panel With {.Top = 500}
+                              Dim lImage As New NControls.Image With {.Bounds = New Rectangle(10, 300, 50, 50), .pImage = Images.EImages.CHECK}
+                              Dim lLabel As New NControls.Label With {.Bounds = New Rectangle(300, 10, 200, 40), .pBorderColorRegular = Color.Blue}
+                              Dim lCheckbox As New NControls.Checkbox With {.Top = 400, .pLabel = "Paid"}
+                              Dim lForm = mShowForm(Of ControlsForm)(lPanel, lImage, lLabel, lCheckbox)
+
+                              lPanel.pWidth = "50%"
+                              lPanel.pHeight = "120"
+                              Assert.Equal(New System.Drawing.Size(lForm.Width \ 2, 120), lPanel.Size)
+
+                              lLabel.Text = "Cow"
+                              Using lShot As Bitmap = mShot(lLabel)
+                                  Assert.Equal(Color.Blue.ToArgb(), lShot.GetPixel(0, 0).ToArgb())
+                                  Assert.Contains(Enumerable.Range(1, 60).SelectMany(Function(x) Enumerable.Range(5, 30).Select(Function(y) lShot.GetPixel(x, y).R)), Function(r) r < 100)
+                              End Using
+
+                              Assert.True(mPumpUntil(Function() lImage.BackColor = lForm.BackColor), "the image is drawn on its parent's colour")
+
+                              mClick(lCheckbox, 8, 8)
+                              Assert.True(mPumpUntil(Function() lCheckbox.pValue))
+                              Assert.Equal(lForm.ClientSize.Width - 6, lCheckbox.Width)
+                          End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MouseFilter_RaisesTheProgramsMouseEvents_MovedPast10Pixels()
+        FormsTests.mRunUi(Sub()
+                              Dim lForm = mShowForm(Of System.Windows.Forms.Form)()
+                              Dim lSeen As New List(Of String)
+                              Dim lFilter As NBasic.NEvent.Filter = NBasic.NEvent.Instance.pFilter
+                              Dim lDown = Sub(s As Object, e As NBasic.NEvent.MouseEventArgs) lSeen.Add("down " & e.mIsMoved())
+                              Dim lMove = Sub(s As Object, e As NBasic.NEvent.MouseEventArgs) lSeen.Add("move " & e.mIsMoved())
+                              Dim lUp = Sub(s As Object, e As NBasic.NEvent.MouseEventArgs) lSeen.Add("up " & e.mIsMoved())
+                              Dim lWheel = Sub(s As Object, e As NBasic.NEvent.MouseEventArgs) lSeen.Add("wheel " & e.pDelta)
+                              AddHandler lFilter.MouseDown, lDown
+                              AddHandler lFilter.MouseMove, lMove
+                              AddHandler lFilter.MouseUp, lUp
+                              AddHandler lFilter.MouseWheel, lWheel
+                              Try
+                                  mMouse(New Point(100, 100))
+                                  Assert.True(mPumpUntil(Function() lSeen.Count > 0))
+                                  lSeen.Clear()
+                                  For Each lStep In {Tuple.Create(100, 1UI, 1), Tuple.Create(108, 0UI, 0), Tuple.Create(120, 0UI, 0), Tuple.Create(120, 1UI, 0), Tuple.Create(120, 4UI, 1)}
+                                      Dim lCount As Integer = lSeen.Count
+                                      mMouse(New Point(lStep.Item1, 100), lStep.Item2, lStep.Item3)
+                                      Assert.True(mPumpUntil(Function() lSeen.Count > lCount), String.Join("|", lSeen))
+                                  Next
+                                  mMouse(New Point(120, 100), 4, 0)
+                                  ' Mono adds moves of its own at a press and a release.
+                                  Dim lEvents As List(Of String) = lSeen.Skip(lSeen.IndexOf("down False")).ToList()
+                                  Assert.Equal("down False|up True|wheel 120", String.Join("|", lEvents.Where(Function(e) Not e.StartsWith("move"))))
+                                  Assert.Equal("move False|move True", String.Join("|", lEvents.Take(lEvents.IndexOf("up True")).Where(Function(e) e.StartsWith("move")).Distinct()))
+                              Finally
+                                  RemoveHandler lFilter.MouseDown, lDown
+                                  RemoveHandler lFilter.MouseMove, lMove
+                                  RemoveHandler lFilter.MouseUp, lUp
+                                  RemoveHandler lFilter.MouseWheel, lWheel
+                              End Try
+                          End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Unit_InPixelsOrPercent_GivesItsSizeInAParent()
+        Assert.Equal(12, Unit.mPixel(12).mGet(320))
+        Assert.Equal(80, Unit.mPercentage(25).mGet(320))
+        Assert.Equal(20, (Unit.mPixel(12) + 8D).mGet(320))
+        Assert.Equal(12, (Unit.mPixel(12) + Unit.mPercentage(8)).mGet(320))
+        Assert.Equal(New SizeF(30, 0), New BRIGHT_Framework.NControls.NBase.NModels.Size(30, Nothing).pSizeF)
+        Assert.Equal(New Point(2, 4), New Position(2.5D, 3.5D).pPoint)
+    End Sub
+
+    <Fact>
+    Public Sub Images_EachMemberGivesItsImage()
+        Assert.Null(Images.mGet(Images.EImages.NOTSET))
+        For Each lImage As Images.EImages In [Enum].GetValues(GetType(Images.EImages))
+            If lImage = Images.EImages.NOTSET Then Continue For
+            Using lBitmap As Bitmap = Images.mGet(lImage)
+                Assert.True(lBitmap IsNot Nothing, lImage.ToString())
+            End Using
+        Next
+    End Sub
+
+End Class
+Public Class DbgTests
+    <Fact>
+    Public Sub Dbg()
+        FormsTests.mRunUi(Sub()
+                              Dim lImage As New NControls.Image With {.Bounds = New Rectangle(10, 300, 50, 50), .pImage = Images.EImages.CHECK}
+                              Dim fl = GetType(NControls.Image).GetField("_backcolorSet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                              Console.WriteLine("DBG set=" & fl.GetValue(lImage).ToString() & " bc=" & lImage.BackColor.ToString())
+                              Dim f = ControlsTests.mShowForm(Of ControlsForm)(lImage)
+                              f.BackColor = Color.Red
+                              Application.DoEvents()
+                              lImage.Refresh()
+                              Console.WriteLine("DBG set=" & fl.GetValue(lImage).ToString() & " bc=" & lImage.BackColor.ToString())
+                          End Sub)
+    End Sub
 End Class

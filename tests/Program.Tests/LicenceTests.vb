@@ -91,11 +91,11 @@ Public Class LicenceTests
                             mWhenShown(Of NTemplates.Message)(
                                 Sub(iMessage)
                                     lSeen.Add(mFind(iMessage, "wLblMessage").Text)
-                                    CType(mFind(iMessage, "wBtnOk"), Button).mClick(False)
+                                    CType(mFind(iMessage, "wBtnOk"), Button).mClick()
                                 End Sub)
                             CType(mFind(iDialog, "wBtnCheck"), Button).mClick(False)
                             lSeen.Add(iDialog.Visible & " " & (mContent(lFile) = lBefore))
-                            CType(mFind(iDialog, "wBtnCancel"), Button).mClick(False)
+                            CType(mFind(iDialog, "wBtnCancel"), Button).mClick()
                         End Sub)
                     lResult = lForm.mShowPhoneCode()
                 End Sub)
@@ -119,7 +119,7 @@ Public Class LicenceTests
             Sub()
                 Dim lForm As FirstForm = Handler.mGetForm(Of FirstForm)()
                 lForm.Show()
-                mWhenShown(Of NTemplates.PhoneCode)(Sub(iDialog) CType(mFind(iDialog, "wBtnCancel"), Button).mClick(False))
+                mWhenShown(Of NTemplates.PhoneCode)(Sub(iDialog) CType(mFind(iDialog, "wBtnCancel"), Button).mClick())
                 lResult = lForm.mShowPhoneCode()
             End Sub)
 

@@ -162,6 +162,7 @@ Namespace BRIGHT_Framework.NImages
       Images._imagePath.Add(EImages.KEYBOARDBACKSPACE, "IconKeyboardBackspace.png")
       Images._imagePath.Add(EImages.KEYBOARDENTER, "IconKeyboardEnter.png")
       Images._imagePath.Add(EImages.KEYBOARDSHIFT, "IconKeyboardShift.png")
+      Images._imagePath.Add(EImages.LABEL, "IconLabel.png")
       Images._imagePath.Add(EImages.LANGUAGE, "IconLanguage.png")
       Images._imagePath.Add(EImages.LICENSE, "IconLicense.png")
       Images._imagePath.Add(EImages.LINE, "IconLine.png")

@@ -230,11 +230,12 @@ Namespace BRIGHT_Framework.NWindows.NControls
         End Property
 
         ''' <summary>
-        ''' Text lives in this class's own field, and setting it repaints immediately.
+        ''' Text lives in this class's own field, and setting it repaints immediately. No text reads
+        ''' as an empty string, as the window is made with it (Mono refuses Nothing).
         ''' </summary>
         Public Overrides Property Text() As String
             Get
-                Return _text
+                Return If(_text, "")
             End Get
             Set(ByVal value As String)
                 _text = value

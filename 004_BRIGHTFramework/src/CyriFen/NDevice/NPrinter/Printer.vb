@@ -63,6 +63,7 @@ Public MustInherit Class Printer
                     mWriteLine(line)
                 Next
             Next
+            mPrint = True
             _windowState.mSetStateSub(Nothing, -1)
             _windowState.mSetStateMain(Language.BRIGHT_PRINT_FINISHEDPRINTING & "..", 100)
             System.Threading.Thread.Sleep(100)

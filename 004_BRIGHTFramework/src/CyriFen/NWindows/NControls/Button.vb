@@ -478,11 +478,12 @@ Namespace BRIGHT_Framework.NWindows.NControls
 
         ''' <summary>
         ''' Unlike pText, this keeps an empty string, which still passes the Nothing checks in
-        ''' mDrawText and mDrawImage. The base Text is not updated.
+        ''' mDrawText and mDrawImage. The base Text is not updated. No text reads as an empty string,
+        ''' as the window is made with it (Mono refuses Nothing).
         ''' </summary>
         Public Overrides Property Text() As String
             Get
-                Return Me._text
+                Return If(Me._text, "")
             End Get
             Set(ByVal value As String)
                 Me._text = value

@@ -105,13 +105,14 @@ Public Class Keyboard
     End Sub
 
     ''' <summary>
-    ''' Creates and lays out the keyboard on first use. On failure the error is logged and Nothing
-    ''' is returned, which every caller checks.
+    ''' Creates and lays out the keyboard on first use, and again once the form it was on has
+    ''' disposed it. On failure the error is logged and Nothing is returned, which every caller
+    ''' checks.
     ''' </summary>
     Public Shared Function mInstance() As Keyboard
         Dim lResult As Keyboard = Nothing
         Try
-            If INSTANCE Is Nothing Then
+            If INSTANCE Is Nothing OrElse INSTANCE.IsDisposed Then
                 INSTANCE = New Keyboard
                 INSTANCE.mInitMain()
                 INSTANCE.mInitButtons()

@@ -62,8 +62,8 @@ Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
             '------------------------------------------------------------------------------------------------
             Me.Text = ""
 
-            ' Select Case True runs the first case whose condition holds. A mode other than ALPHA
-            ' or NUMERIC leaves Text empty, so the key paints with no caption.
+            ' Select Case True runs the first case whose condition holds. NUMERIC and
+            ' NUMERIC_SYMBOL (the "123" mode) both show the numeric captions.
             Select Case True
                 Case _mode = EMode.ALPHA AndAlso _caps = False
                     Me.Text = _textAlphaRegular
@@ -71,10 +71,10 @@ Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
                 Case _mode = EMode.ALPHA AndAlso _caps = True
                     Me.Text = _textAlphaCaps
 
-                Case _mode = EMode.NUMERIC AndAlso _caps = False
+                Case _mode <> EMode.ALPHA AndAlso _caps = False
                     Me.Text = _textNumericRegular
 
-                Case _mode = EMode.NUMERIC AndAlso _caps = True
+                Case _mode <> EMode.ALPHA AndAlso _caps = True
                     Me.Text = _textNumericCaps
 
             End Select

@@ -72,7 +72,15 @@ Public Class Gridview
     End Sub
 #End Region
 #Region "Event Functions"
-
+    ''' <summary>A click on a record row selects its record and raises eSelected.</summary>
+    Protected Sub hOnClick(iSender As Object, iEventArgs As EventArgs) Handles _table.eClick
+        Dim lEventArgs As MouseEventArgs = DirectCast(iEventArgs, MouseEventArgs)
+        Dim lRow As NRender.Row = _table.mGetRow(iSender, lEventArgs.X, lEventArgs.Y)
+        If lRow Is Nothing OrElse lRow.pType <> NEnums.ERowType.RECORD Then Exit Sub
+        ' The row of no record (pShowNone) has no cells; a record is hit on one of its cells.
+        If lRow.pObject IsNot Nothing AndAlso lRow.mGetCell(lEventArgs.X, lEventArgs.Y) Is Nothing Then Exit Sub
+        mSetSelected(lRow.pObject, True)
+    End Sub
 #End Region
 #Region "Non-Interface Functions"
     Private Delegate Sub dOnFilter()

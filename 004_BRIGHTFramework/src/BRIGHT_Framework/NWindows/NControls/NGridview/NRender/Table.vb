@@ -353,7 +353,11 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
 
                 lMouseEventArgs = Nothing
                 If TypeOf iEventArgs Is MouseEventArgs Then
+                    ' The desktop's Click carries the point in the panel: it is moved onto the
+                    ' screen, the space mGetRow tests against.
                     lMouseEventArgs = DirectCast(iEventArgs, MouseEventArgs)
+                    Dim lPoint As Point = iSender.PointToScreen(lMouseEventArgs.Location)
+                    lMouseEventArgs = New MouseEventArgs(lMouseEventArgs.Button, lMouseEventArgs.Clicks, lPoint.X, lPoint.Y, 0)
                 Else
                     ' A Click without mouse data becomes a left single click at MousePosition,
                     ' which is in screen coordinates, the same space mGetRow tests against.
