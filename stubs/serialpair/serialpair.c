@@ -2,7 +2,7 @@
  * as tty0tty, which can't be had here). A pseudo-terminal pair made with socat carries the bytes,
  * but the kernel's pty answers ENOTTY to the modem-line and serial-info ioctls, which Mono's
  * SerialPort calls on Open (DTR/RTS, and a custom baud rate such as the printers' 9200). Preloaded
- * (LD_PRELOAD=libserialpair.so, set for the tests by tests/Program.Tests/serialpair.runsettings),
+ * (LD_PRELOAD=libserialpair.so, which tests/Program.Tests/Program.Tests.vbproj sets for its tests),
  * it answers those ioctls on a pty: the modem lines keep what is set, the serial info is accepted.
  * Every other call goes to the system's ioctl unchanged. */
 #define _GNU_SOURCE

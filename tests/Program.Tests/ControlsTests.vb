@@ -22,8 +22,8 @@ Public Class ControlsRecord
 End Class
 
 ''' <summary>
-''' The controls of 004 on a form of the display, driven as a user does: mouse clicks through the
-''' X server (XTest), keys through the focused control.
+''' The controls of 004 on a form of the display, driven as a user does: the mouse and the keys
+''' through the X server (XTest), the keys going to the focused control.
 ''' </summary>
 <Collection("Windows")>
 Public Class ControlsTests
@@ -116,8 +116,13 @@ Public Class ControlsTests
                               Keyboard.mHide()
                               Assert.False(Keyboard.mInstance().Visible)
 
+                              ' Closing the form disposes the keyboard on it; the next form gets a new one.
+                              lForm.Dispose()
+                              lBox = New TextBox With {.Width = 200}
+                              lForm = mShowForm(Of System.Windows.Forms.Form)(lBox)
+                              lBox.Focus()
                               Keyboard.mShow(lBox, NKeyboard.EMode.NUMERIC, True)
-                              lPress("wBtnR", "qW3$")
+                              lPress("wBtnR", "$")
                           End Sub)
     End Sub
 
@@ -150,7 +155,7 @@ Public Class ControlsTests
                               Dim lPanel As New NControls.Panel With {.Top = 500}
                               Dim lImage As New NControls.Image With {.Bounds = New Rectangle(10, 300, 50, 50), .pImage = Images.EImages.CHECK}
                               Dim lLabel As New NControls.Label With {.Bounds = New Rectangle(300, 10, 200, 40), .pBorderColorRegular = Color.Blue}
-                              Dim lCheckbox As New NControls.Checkbox With {.Top = 400, .pLabel = "Paid"}
+                              Dim lCheckbox As New NControls.Checkbox With {.Bounds = New Rectangle(10, 400, 200, 30), .pLabel = "Paid"}
                               Dim lForm = mShowForm(Of ControlsForm)(lPanel, lImage, lLabel, lCheckbox)
 
                               lPanel.pWidth = "50%"
@@ -165,9 +170,89 @@ Public Class ControlsTests
 
                               Assert.True(mPumpUntil(Function() lImage.BackColor = lForm.BackColor), "the image is drawn on its parent's colour")
 
+                              ' The checkbox lays itself out over the parent's width when painted.
+                              Assert.True(mPumpUntil(Function() lCheckbox.Width = lForm.ClientSize.Width - 6), "layout")
                               mClick(lCheckbox, 8, 8)
-                              Assert.True(mPumpUntil(Function() lCheckbox.pValue))
-                              Assert.Equal(lForm.ClientSize.Width - 6, lCheckbox.Width)
+                              Assert.True(mPumpUntil(Function() lCheckbox.pValue), "checked")
+                          End Sub)
+    End Sub
+
+    Private Shared Function mRecords() As List(Of ControlsRecord)
+        Return New List(Of ControlsRecord) From {New ControlsRecord(1, "1", "Cow"), New ControlsRecord(2, "2", "Pig"), New ControlsRecord(3, "3", "Hen")}
+    End Function
+
+    <Fact>
+    Public Sub Grid_DoubleClickEnterAndSingleSelectMove_RaiseESelect()
+        FormsTests.mRunUi(Sub()
+                              Dim lRecords = mRecords()
+                              Dim lGrid As New Grid With {.Bounds = New Rectangle(10, 10, 400, 200)}
+                              Dim lForm = mShowForm(Of ControlsForm)(lGrid)
+                              lGrid.pDataSource = lRecords
+                              Dim lSelects As Integer = 0
+                              AddHandler lGrid.eSelect, Sub() lSelects += 1
+
+                              Dim lCell As Rectangle = lGrid.GetCellBounds(1, 0)
+                              mClick(lGrid, lCell.X - 5, lCell.Y + 3)
+                              mClick(lGrid, lCell.X - 5, lCell.Y + 3)
+                              Assert.True(mPumpUntil(Function() lSelects = 1), "double click")
+                              lGrid.Focus()
+                              mKeys(&HFF0D)
+                              Assert.True(mPumpUntil(Function() lSelects = 2), "enter")
+                              Assert.Same(lRecords(1), lGrid.pSelected)
+                              lGrid.pEnableSingleSelect = True
+                              lGrid.CurrentCell = New DataGridCell(2, 0)
+                              Assert.True(mPumpUntil(Function() lSelects = 3), "move")
+                              Assert.Same(lRecords(2), lGrid.pSelected)
+                          End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Choice_HotkeyUnknownCodeAndListForm()
+        FormsTests.mRunUi(Sub()
+                              Dim lRecords = mRecords()
+                              Dim lChoice As New Choice With {.Bounds = New Rectangle(3, 10, 234, 45), .pTitle = "Animal"}
+                              lChoice.mSet(Of ControlsRecord)("pId", "pHotkey", "pCode", "pDescription")
+                              lChoice.mFill(lRecords)
+                              Dim lForm = mShowForm(Of ControlsForm)(lChoice)
+                              Dim lChanged As Integer = 0
+                              AddHandler lChoice.eChanged, Sub() lChanged += 1
+                              Dim lField As TextBox = lChoice.Controls.OfType(Of TextBox)().First()
+                              ' The user reads each message shown and taps its OK.
+                              Dim lMessages As New List(Of String)
+                              Dim lTimer As New System.Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+                              AddHandler lTimer.Tick, Sub()
+                                                          Dim lMessage = Application.OpenForms.OfType(Of NForms.NTemplates.Message)().FirstOrDefault()
+                                                          If lMessage Is Nothing OrElse Not lMessage.Visible Then Exit Sub
+                                                          lMessages.Add(lMessage.Controls.Find("wLblMessage", True)(0).Text)
+                                                          CType(lMessage.Controls.Find("wBtnOk", True)(0), NControls.Button).mClick(False)
+                                                      End Sub
+
+                              lChoice.mFocus()
+                              Assert.True(mPumpUntil(Function() lField.Focused), "focus")
+                              mKeys(Asc("2"), &HFF0D)
+                              Assert.True(mPumpUntil(Function() lChanged = 1), String.Join("|", lMessages))
+                              Assert.Same(lRecords(1), lChoice.pValue)
+
+                              lChoice.mFocus()
+                              Assert.True(mPumpUntil(Function() lField.Focused), "focus")
+                              mKeys(Asc("9"), &HFF0D)
+                              Assert.True(mPumpUntil(Function() lMessages.Count = 1 AndAlso lForm.Visible), "message: " & String.Join("|", lMessages))
+                              Assert.Equal(ValteVio.Language.CONTROL_CHOICELIST_INVALIDCODE, lMessages(0))
+                              Assert.Same(lRecords(1), lChoice.pValue)
+
+                              mClick(lChoice.Controls.OfType(Of NControls.Button)().First())
+                              Dim lList As NChoice.Form = Nothing
+                              Assert.True(mPumpUntil(Function()
+                                                         lList = Application.OpenForms.OfType(Of NChoice.Form)().FirstOrDefault()
+                                                         Return lList IsNot Nothing AndAlso lList.Visible
+                                                     End Function), "list: " & String.Join("|", lMessages))
+                              Dim lGrid = CType(lList.Controls.Find("wDgrOverview", True)(0), Grid)
+                              Dim lCell As Rectangle = lGrid.GetCellBounds(2, 0)
+                              mClick(lGrid, lCell.X + 5, lCell.Y + 3)
+                              Assert.True(mPumpUntil(Function() lGrid.CurrentRowIndex = 2), "row")
+                              mClick(lList.Controls.Find("wBtnSelect", True)(0))
+                              Assert.True(mPumpUntil(Function() lChanged = 2 AndAlso lForm.Visible), "picked")
+                              Assert.Same(lRecords(2), lChoice.pValue)
                           End Sub)
     End Sub
 
@@ -186,6 +271,7 @@ Public Class ControlsTests
                               AddHandler lFilter.MouseUp, lUp
                               AddHandler lFilter.MouseWheel, lWheel
                               Try
+                                  mMouse(New Point(90, 100))
                                   mMouse(New Point(100, 100))
                                   Assert.True(mPumpUntil(Function() lSeen.Count > 0))
                                   lSeen.Clear()
@@ -229,19 +315,4 @@ Public Class ControlsTests
         Next
     End Sub
 
-End Class
-Public Class DbgTests
-    <Fact>
-    Public Sub Dbg()
-        FormsTests.mRunUi(Sub()
-                              Dim lImage As New NControls.Image With {.Bounds = New Rectangle(10, 300, 50, 50), .pImage = Images.EImages.CHECK}
-                              Dim fl = GetType(NControls.Image).GetField("_backcolorSet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                              Console.WriteLine("DBG set=" & fl.GetValue(lImage).ToString() & " bc=" & lImage.BackColor.ToString())
-                              Dim f = ControlsTests.mShowForm(Of ControlsForm)(lImage)
-                              f.BackColor = Color.Red
-                              Application.DoEvents()
-                              lImage.Refresh()
-                              Console.WriteLine("DBG set=" & fl.GetValue(lImage).ToString() & " bc=" & lImage.BackColor.ToString())
-                          End Sub)
-    End Sub
 End Class

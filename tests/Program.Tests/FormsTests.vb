@@ -35,7 +35,12 @@ Public Class FormsTests
                                   End Sub)
         lThread.SetApartmentState(ApartmentState.STA)
         lThread.Start()
-        Assert.True(lThread.Join(60000), "UI thread hung")
+        If Not lThread.Join(60000) Then
+            ' A hung UI thread (e.g. a dialog left open) is ended, so it can't block the next tests.
+            lThread.Abort()
+            lThread.Join(5000)
+            Throw New TimeoutException("UI thread hung", lError)
+        End If
         If lError IsNot Nothing Then Throw New Exception("UI thread failed", lError)
     End Sub
 

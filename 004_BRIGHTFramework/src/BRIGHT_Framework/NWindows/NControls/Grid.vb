@@ -114,6 +114,8 @@ Namespace BRIGHT_Framework.NWindows.NControls
             ' A value that the list's IndexOf does not find leaves the selection unchanged.
             If (index < 0) Then Exit Sub
 
+            ' Mono's DataGrid takes a current row only once its window exists.
+            If Not IsHandleCreated Then CreateHandle()
             CurrentRowIndex = index
             [Select](index)
 

@@ -60,7 +60,6 @@ Namespace BRIGHT_Framework.NWindows.NControls
         pForm.mMessage(NForms.NTemplates.Message.EMode.FAILED, ValteVio.Language.CONTROL_CHOICELIST_INVALIDCODE, -1, False)
       Else
         mSetItem(_item)
-        RaiseEvent eChanged()
       End If
     End Sub
 

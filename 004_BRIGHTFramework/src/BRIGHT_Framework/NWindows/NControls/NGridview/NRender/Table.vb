@@ -844,10 +844,10 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                 lHeight = Me._gridview.pRowHeight.mGet(Me.Height)
                 lYEnd = lY + lHeight + 1
 
-                ' A row that would end past 65535 starts a new page at Y 0, so each page's content
-                ' height stays at or below 65535. With rows of height 20 (21 with the gap), rows 0
-                ' to 3119 fit on page 0 and that page's content height is 65520.
-                If lYEnd > 65535 Then
+                ' A row that would end past 32767, the tallest window X11 makes, starts a new page at
+                ' Y 0, so each page's content height stays at or below it. With rows of height 20 (21
+                ' with the gap), rows 0 to 1559 fit on page 0 and that page's content height is 32760.
+                If lYEnd > 32767 Then
                     lPage += 1
                     lY = 0
                 End If
