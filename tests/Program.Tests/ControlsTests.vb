@@ -152,7 +152,7 @@ Public Class ControlsTests
     <Fact>
     Public Sub ImageLabelPanelCheckbox_ShowWhatTheyAreGiven()
         FormsTests.mRunUi(Sub()
-                              Dim lPanel As New NControls.Panel With {.Top = 500}
+                              Dim lPanel As New NControls.Panel With {.Top = 450}
                               Dim lImage As New NControls.Image With {.Bounds = New Rectangle(10, 300, 50, 50), .pImage = Images.EImages.CHECK}
                               Dim lLabel As New NControls.Label With {.Bounds = New Rectangle(300, 10, 200, 40), .pBorderColorRegular = Color.Blue}
                               Dim lCheckbox As New NControls.Checkbox With {.Bounds = New Rectangle(10, 400, 200, 30), .pLabel = "Paid"}
