@@ -40,6 +40,7 @@ Namespace Microsoft.Tools.ServiceModel
         Private _remoteAddress As EndpointAddress
         Private _parameters As New BindingParameterCollection
         Private _factory As IChannelFactory(Of IRequestChannel)
+        Private Shared ReadOnly _serializers As New Dictionary(Of Type, XmlSerializer)
 
 #End Region
 
@@ -108,9 +109,8 @@ Namespace Microsoft.Tools.ServiceModel
 
             ' request body written with XmlSerializer
             Dim lBody As New MemoryStream
-            Dim lSerializer As New XmlSerializer(GetType(TRequest), iInfo.ExtraTypes)
             Using lWriter As XmlWriter = XmlWriter.Create(lBody)
-                lSerializer.Serialize(lWriter, iRequest)
+                mGetSerializer(GetType(TRequest), iInfo.ExtraTypes).Serialize(lWriter, iRequest)
             End Using
             lBody.Position = 0
             Dim lRequest As Message = Message.CreateMessage(_binding.MessageVersion, iInfo.Action, XmlReader.Create(lBody))
@@ -124,11 +124,30 @@ Namespace Microsoft.Tools.ServiceModel
                     Throw New CFFaultException(lFault.Reason.GetMatchingTranslation().Text)
                 End If
                 Using lReader As XmlDictionaryReader = lReply.GetReaderAtBodyContents()
-                    Return CType(New XmlSerializer(GetType(TResponse), iInfo.ExtraTypes).Deserialize(lReader), TResponse)
+                    Return CType(mGetSerializer(GetType(TResponse), iInfo.ExtraTypes).Deserialize(lReader), TResponse)
                 End Using
             Finally
                 If lChannel.State = CommunicationState.Opened Then lChannel.Close() Else lChannel.Abort()
             End Try
+        End Function
+
+#End Region
+
+#Region "Private methods"
+
+        ''' <summary>
+        ''' The serializer of a body type with its operation's extra types, made once: XmlSerializer
+        ''' reuses none that it made with extra types, and making one generates code.
+        ''' </summary>
+        Private Shared Function mGetSerializer(ByVal iType As Type, ByVal iExtraTypes As Type()) As XmlSerializer
+            SyncLock _serializers
+                Dim lSerializer As XmlSerializer = Nothing
+                If Not _serializers.TryGetValue(iType, lSerializer) Then
+                    lSerializer = New XmlSerializer(iType, iExtraTypes)
+                    _serializers.Add(iType, lSerializer)
+                End If
+                Return lSerializer
+            End SyncLock
         End Function
 
 #End Region
