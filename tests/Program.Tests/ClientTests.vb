@@ -19,31 +19,43 @@ Public Class ClientTests
     Private _server As Process
 
     Public Sub New()
-        Dim lListener As New TcpListener(IPAddress.Loopback, 0)
-        lListener.Start()
-        _port = CType(lListener.LocalEndpoint, IPEndPoint).Port
-        lListener.Stop()
-        mStartServer()
+        _port = mFreePort()
+        _server = mStartServer(_port, _folder)
     End Sub
 
-    Private Sub mStartServer()
+    ''' <summary>A free port of 127.0.0.1.</summary>
+    Friend Shared Function mFreePort() As Integer
+        Dim lListener As New TcpListener(IPAddress.Loopback, 0)
+        lListener.Start()
+        mFreePort = CType(lListener.LocalEndpoint, IPEndPoint).Port
+        lListener.Stop()
+    End Function
+
+    ''' <summary>
+    ''' Starts the server stand-in on iPort with iFolder, ready once GET / answers; iOnOutput sees
+    ''' each line it writes.
+    ''' </summary>
+    Friend Shared Function mStartServer(ByVal iPort As Integer, ByVal iFolder As String, Optional ByVal iOnOutput As Action(Of String) = Nothing) As Process
         Dim lExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Server.exe")
         Dim lMono = Type.GetType("Mono.Runtime") IsNot Nothing
-        Dim lInfo As New ProcessStartInfo(If(lMono, "mono", lExe), If(lMono, """" & lExe & """ ", "") & _port & " """ & _folder & """") With {
+        Dim lInfo As New ProcessStartInfo(If(lMono, "mono", lExe), If(lMono, """" & lExe & """ ", "") & iPort & " """ & iFolder & """") With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        _server = Process.Start(lInfo)
-        _server.BeginOutputReadLine()
-        _server.BeginErrorReadLine()
-        ' ready when GET / answers
+        Dim lServer = Process.Start(lInfo)
+        AddHandler lServer.OutputDataReceived, Sub(s, e)
+                                                   If e.Data IsNot Nothing AndAlso iOnOutput IsNot Nothing Then iOnOutput(e.Data)
+                                               End Sub
+        lServer.BeginOutputReadLine()
+        lServer.BeginErrorReadLine()
         For i = 1 To 100
             Try
-                WebRequest.Create("http://127.0.0.1:" & _port & "/").GetResponse().Close()
-                Return
+                WebRequest.Create("http://127.0.0.1:" & iPort & "/").GetResponse().Close()
+                Exit For
             Catch ex As WebException
                 Threading.Thread.Sleep(100)
             End Try
         Next
-    End Sub
+        Return lServer
+    End Function
 
     Private Sub mStopServer()
         If Not _server.HasExited Then _server.Kill()
@@ -204,7 +216,7 @@ Public Class ClientTests
         Dim lClient = mClient()
         Assert.True(lClient.mConnect())
         mStopServer()
-        mStartServer()
+        _server = mStartServer(_port, _folder)
 
         Assert.Null(lClient.mGetAbout())
         Assert.False(lClient.mDeletePrintDevice(Guid.NewGuid().ToString()))

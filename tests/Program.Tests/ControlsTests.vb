@@ -36,9 +36,9 @@ Public Class ControlsTests
     Private Declare Function XTestFakeKeyEvent Lib "libXtst.so.6" (ByVal iDisplay As IntPtr, ByVal iKeycode As UInteger, ByVal iPress As Integer, ByVal iDelay As UInteger) As Integer
     Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal iDisplay As IntPtr, ByVal iButton As UInteger, ByVal iPress As Integer, ByVal iDelay As UInteger) As Integer
 
-    ''' <summary>Pumps the message loop until iDone holds or 5 seconds pass.</summary>
-    Friend Shared Function mPumpUntil(ByVal iDone As Func(Of Boolean)) As Boolean
-        Dim lEnd As Date = Date.Now.AddSeconds(5)
+    ''' <summary>Pumps the message loop until iDone holds or iMilliseconds pass.</summary>
+    Friend Shared Function mPumpUntil(ByVal iDone As Func(Of Boolean), Optional ByVal iMilliseconds As Integer = 5000) As Boolean
+        Dim lEnd As Date = Date.Now.AddMilliseconds(iMilliseconds)
         Do
             Application.DoEvents()
             If iDone() Then Return True

@@ -20,16 +20,7 @@ End Class
 Public Class CoredllJobsTests
 
     ''' <summary>The user's key on the display: down, or up with &amp;H2.</summary>
-    Private Declare Sub keybd_event Lib "coredll" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Integer, ByVal dwExtraInfo As Integer)
-
-    Private Shared Function mPumpUntil(ByVal iDone As Func(Of Boolean), ByVal iMilliseconds As Integer) As Boolean
-        Dim lEnd As Date = Date.Now.AddMilliseconds(iMilliseconds)
-        While Not iDone() AndAlso Date.Now < lEnd
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-        Return iDone()
-    End Function
+    Friend Declare Sub keybd_event Lib "coredll" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Integer, ByVal dwExtraInfo As Integer)
 
     ''' <summary>Shows a form with a focused text box.</summary>
     Private Shared Function mShowTextBox(ByVal iForm As Form) As TextBox
@@ -61,7 +52,7 @@ Public Class CoredllJobsTests
                               BS_System.Device.mSendKey(BS_System.Device.EKeys.CTRL, BS_System.Device.EKeys.V)
                               BS_System.Device.mBeep()
 
-                              Assert.True(mPumpUntil(Function() lTextBox.Text = "ab982", 3000), lTextBox.Text)
+                              Assert.True(ControlsTests.mPumpUntil(Function() lTextBox.Text = "ab982", 3000), lTextBox.Text)
                           End Sub)
         Dim lId As String = File.ReadAllText("/etc/machine-id").Trim().ToUpper()
         Assert.Equal(lId.Substring(0, 16) & "-" & lId.Substring(16), BS_System.Device.mGetDeviceID())
@@ -80,7 +71,7 @@ Public Class CoredllJobsTests
                               Dim lEnter As Control = lForm.Controls.Find("wBtnEnter", True)(0)
                               GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lEnter, {EventArgs.Empty})
 
-                              Assert.True(mPumpUntil(Function() lKeys.Contains(Keys.Enter), 3000))
+                              Assert.True(ControlsTests.mPumpUntil(Function() lKeys.Contains(Keys.Enter), 3000))
                           End Sub)
     End Sub
 
@@ -171,7 +162,7 @@ Public Class CoredllJobsTests
                      Sub(iScanned, iTagFile)
                          File.WriteAllText(iTagFile, "528000012345678")
                          keybd_event(Keys.F4, 0, 0, 0)
-                         Assert.True(mPumpUntil(Function() iScanned.Count = 1, 5000))
+                         Assert.True(ControlsTests.mPumpUntil(Function() iScanned.Count = 1, 5000))
                          keybd_event(Keys.F4, 0, 2, 0)
                          Assert.Equal("528000012345678", iScanned(0))
 
@@ -183,10 +174,10 @@ Public Class CoredllJobsTests
                                                End Sub)
                          lUp.Start()
                          keybd_event(Keys.F4, 0, 0, 0)
-                         mPumpUntil(Function() Not lUp.IsAlive, 5000)
-                         mPumpUntil(Function() False, 300)
+                         ControlsTests.mPumpUntil(Function() Not lUp.IsAlive, 5000)
+                         ControlsTests.mPumpUntil(Function() False, 300)
                          File.WriteAllText(iTagFile, "528000099999999")
-                         mPumpUntil(Function() False, 500)
+                         ControlsTests.mPumpUntil(Function() False, 500)
                          Assert.Equal(1, iScanned.Count)
                      End Sub)
     End Sub
@@ -198,10 +189,10 @@ Public Class CoredllJobsTests
                          ' The reading time of a new reader is 5 s; then the reader answers NOTAG,
                          ' which ends the read, so F4 held down starts the next one.
                          keybd_event(Keys.F4, 0, 0, 0)
-                         mPumpUntil(Function() False, 6000)
+                         ControlsTests.mPumpUntil(Function() False, 6000)
                          File.WriteAllText(iTagFile, "528000012345678")
                          keybd_event(Keys.F4, 0, 0, 0)
-                         Assert.True(mPumpUntil(Function() iScanned.Count > 0, 3000))
+                         Assert.True(ControlsTests.mPumpUntil(Function() iScanned.Count > 0, 3000))
                          keybd_event(Keys.F4, 0, 2, 0)
                          Assert.Equal({"528000012345678"}, iScanned)
                      End Sub)

@@ -24,18 +24,6 @@ Imports Xunit
 <Collection("Windows")>
 Public Class DevicesTests
 
-    ''' <summary>A key pressed and released on the display (stubs/coredll, XTest).</summary>
-    Private Declare Sub keybd_event Lib "coredll" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Integer, ByVal dwExtraInfo As Integer)
-
-    Private Shared Function mPumpUntil(ByVal iDone As Func(Of Boolean)) As Boolean
-        Dim lEnd As Date = Date.Now.AddSeconds(5)
-        While Not iDone() AndAlso Date.Now < lEnd
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-        Return iDone()
-    End Function
-
     Private Shared Sub mTrigger(ByVal iDown As Boolean)
         PsionTeklogix.Trigger.TriggerControl.mTrigger(CType(90, PsionTeklogix.Keyboard.Key), iDown)
     End Sub
@@ -258,15 +246,15 @@ Public Class DevicesTests
                                                       iArgs.pHandled = True
                                                   End Sub
                     AddHandler lKeyboard.KeyUp, Sub(iSender, iArgs) lHooked.Add("up " & iArgs.pKeyCode.ToString())
-                    keybd_event(Keys.F4, 0, 0, 0)
-                    keybd_event(Keys.F4, 0, 2, 0)
-                    keybd_event(Keys.A, 0, 0, 0)
-                    keybd_event(Keys.A, 0, 2, 0)
-                    Assert.True(mPumpUntil(Function() lBox.Count = 1))
+                    CoredllJobsTests.keybd_event(Keys.F4, 0, 0, 0)
+                    CoredllJobsTests.keybd_event(Keys.F4, 0, 2, 0)
+                    CoredllJobsTests.keybd_event(Keys.A, 0, 0, 0)
+                    CoredllJobsTests.keybd_event(Keys.A, 0, 2, 0)
+                    Assert.True(ControlsTests.mPumpUntil(Function() lBox.Count = 1))
                 End Using
-                keybd_event(Keys.F4, 0, 0, 0)
-                keybd_event(Keys.F4, 0, 2, 0)
-                Assert.True(mPumpUntil(Function() lBox.Count = 2))
+                CoredllJobsTests.keybd_event(Keys.F4, 0, 0, 0)
+                CoredllJobsTests.keybd_event(Keys.F4, 0, 2, 0)
+                Assert.True(ControlsTests.mPumpUntil(Function() lBox.Count = 2))
                 Assert.Equal({"down F4", "up F4"}, lHooked)
                 Assert.Equal(New Keys() {Keys.A, Keys.F4}, lBox.ToArray())
             End Sub)

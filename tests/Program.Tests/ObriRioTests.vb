@@ -1,7 +1,5 @@
 Imports System.Diagnostics
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports BRIGHT_Framework.NDevice.NConnection
@@ -27,23 +25,10 @@ Public Class ObriRioTests
     Private _states As New Dictionary(Of String, EState)
 
     Public Sub New()
-        _port = mFreePort()
-        Dim lExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Server.exe")
-        Dim lMono = Type.GetType("Mono.Runtime") IsNot Nothing
-        _server = Process.Start(New ProcessStartInfo(If(lMono, "mono", lExe), If(lMono, """" & lExe & """ ", "") & _port & " """ & _folder & """") With {
-            .UseShellExecute = False, .RedirectStandardOutput = True})
-        AddHandler _server.OutputDataReceived, Sub(s, e)
-                                                   If e.Data IsNot Nothing Then SyncLock _served : _served.Add(e.Data) : End SyncLock
-                                               End Sub
-        _server.BeginOutputReadLine()
-        For i = 1 To 100
-            Try
-                WebRequest.Create("http://127.0.0.1:" & _port & "/").GetResponse().Close()
-                Exit For
-            Catch ex As WebException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
+        _port = ClientTests.mFreePort()
+        _server = ClientTests.mStartServer(_port, _folder, Sub(iLine)
+                                                             SyncLock _served : _served.Add(iLine) : End SyncLock
+                                                         End Sub)
         Directory.CreateDirectory(Path.Combine(_folder, "ToClient"))
         ' the program builds its client once per process: each test starts without one
         GetType(ObriRio.NApplication.Memory).GetField("_client", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
@@ -58,13 +43,6 @@ Public Class ObriRioTests
         If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
         If Directory.Exists(APPLICATION_FOLDER) Then Directory.Delete(APPLICATION_FOLDER, True)
     End Sub
-
-    Private Shared Function mFreePort() As Integer
-        Dim lListener As New TcpListener(IPAddress.Loopback, 0)
-        lListener.Start()
-        mFreePort = CType(lListener.LocalEndpoint, IPEndPoint).Port
-        lListener.Stop()
-    End Function
 
     Private Shared Function mSteps(ByVal iWindow As Form) As IEnumerable(Of ObriRio.NControls.State)
         Return iWindow.Controls.Find("wPnlContent", True)(0).Controls.OfType(Of ObriRio.NControls.State)()
@@ -178,7 +156,7 @@ Public Class ObriRioTests
         Assert.Equal("0", mRun({}))
         Assert.Contains("IndexOutOfRangeException", mLastFailure())
 
-        Assert.Equal("0", mRun({"127.0.0.1", mFreePort().ToString()}))
+        Assert.Equal("0", mRun({"127.0.0.1", ClientTests.mFreePort().ToString()}))
         Dim lMessage = mLastFailure()
         Assert.Contains("Failed to connect to the server", lMessage)
         Assert.Contains(" - SERVICE: unavailable", lMessage)
