@@ -79,6 +79,7 @@ static KeySym keysym(int vk) {
   if (vk >= '0' && vk <= '9') return XK_0 + vk - '0';
   if (vk >= 'A' && vk <= 'Z') return XK_a + vk - 'A';
   if (vk >= 0x60 && vk <= 0x69) return XK_KP_0 + vk - 0x60;
+  if (vk == 0x86) return XK_Return; /* Windows CE's action key, which stands for Enter */
   if (vk >= 0x70 && vk <= 0x87) return XK_F1 + vk - 0x70;
   switch (vk) {
   case 0x08: return XK_BackSpace;  case 0x09: return XK_Tab;       case 0x0D: return XK_Return;

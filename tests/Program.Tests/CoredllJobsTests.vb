@@ -43,16 +43,19 @@ Public Class CoredllJobsTests
     End Function
 
     <Fact>
-    Public Sub Device_SendKeysToFocusedBox_PastesWithCtrlV_GivesMachineId()
+    Public Sub Device_SendKeysToFocusedBox_PastesWithCtrlV_EnterAsTheDevicesKey_GivesMachineId()
         FormsTests.mRunUi(Sub()
                               Dim lTextBox As TextBox = mShowTextBox(New Form)
+                              Dim lKeys As New List(Of Keys)
+                              AddHandler lTextBox.KeyDown, Sub(iSender, iArgs) lKeys.Add(iArgs.KeyCode)
                               Clipboard.SetText("982")
 
                               BS_System.Device.mSendKeys(Keys.A, Keys.B)
                               BS_System.Device.mSendKey(BS_System.Device.EKeys.CTRL, BS_System.Device.EKeys.V)
+                              BS_System.Device.mSendKey(BS_System.Device.EKeys.ENTER)
                               BS_System.Device.mBeep()
 
-                              Assert.True(ControlsTests.mPumpUntil(Function() lTextBox.Text = "ab982", 3000), lTextBox.Text)
+                              Assert.True(ControlsTests.mPumpUntil(Function() lTextBox.Text = "ab982" And lKeys.Contains(Keys.Enter), 3000), lTextBox.Text)
                           End Sub)
         Dim lId As String = File.ReadAllText("/etc/machine-id").Trim().ToUpper()
         Assert.Equal(lId.Substring(0, 16) & "-" & lId.Substring(16), BS_System.Device.mGetDeviceID())

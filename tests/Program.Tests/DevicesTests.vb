@@ -219,6 +219,12 @@ Public Class DevicesTests
             Dim lScannerDevice As String = mSoundDevice(lFolder, "SCANNER")
             lScanner.mPlaySound(Scanner.ESound.OK)
             Assert.True(SpinWait.SpinUntil(Function() File.Exists(lScannerDevice), 5000))
+
+            ' Samples beyond the 44-byte wave header arrive once the player is done, at the
+            ' latest as its program ends.
+            Dim lSamples As String = mSoundDevice(lFolder, "SAMPLES")
+            SecondProcess.mRun("sound")
+            Assert.InRange(New FileInfo(lSamples).Length, 45, Long.MaxValue)
         Finally
             Factory.mCleanup()
             Environment.SetEnvironmentVariable("ALSA_CONFIG_PATH", Nothing)

@@ -26,11 +26,12 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub Application_RunningHeldUntilShutdownNone_ShutdownReadsBackItsAction()
+    Public Sub Application_RunningHeldUntilShutdownNone_SeenByAnotherProcess_ShutdownReadsBackItsAction()
         Application.pApplicationShutdown = Application.EShutdownAction.NONE
         Assert.False(Application.pApplicationRunning)
         Application.pApplicationRunning = True
-        ' A second holder of RUNNING.txt sees it held.
+        ' Another process, and a second holder of RUNNING.txt in this one, see it held.
+        Assert.Equal("True", SecondProcess.mRun("running"))
         Assert.True(Application.pApplicationRunning)
 
         Application.pApplicationShutdown = Application.EShutdownAction.NORMAL
@@ -66,12 +67,14 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub Lock_SecondHolderHasNoneUntilFirstIsDisposed()
+    Public Sub Lock_SecondHolderHereOrInAnotherProcessHasNoneUntilFirstIsDisposed()
         Dim lFirst As New Lock()
+        Assert.Equal("False", SecondProcess.mRun("lock"))
         Dim lSecond As New Lock()
         Assert.True(lFirst.pHasLock)
         Assert.False(lSecond.pHasLock)
         lFirst.Dispose()
+        Assert.Equal("True", SecondProcess.mRun("lock"))
         Using lThird As New Lock()
             Assert.True(lThird.pHasLock)
         End Using

@@ -38,13 +38,17 @@ Public Class [Lock]
     ''' This will fail if another process is using the file
     ''' </summary>
     Private Sub mInitStream()
-        ' FileShare.None makes the open exclusive. A second holder's open throws, the exception is
-        ' swallowed, and _stream stays Nothing, so pHasLock is False. pCurrentFolder is
-        ' concatenated directly, so it must end with a path separator.
+        ' FileShare.None makes the open exclusive within this process, the byte-range lock for
+        ' other processes too (Mono enforces share modes only inside one process). A second holder
+        ' fails on one of them, the exception is swallowed, and _stream stays Nothing, so pHasLock
+        ' is False. pCurrentFolder is concatenated directly, so it must end with a path separator.
         Try
             ' Open the file as a stream
             _stream = New IO.FileStream(BRIGHT_Framework.BS_Tools.BS_System.Application.pCurrentFolder & "lock.dat", IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite, IO.FileShare.None)
+            _stream.Lock(0, 1)
         Catch ex As System.Exception
+            If Not _stream Is Nothing Then _stream.Close()
+            _stream = Nothing
         End Try
     End Sub
 

@@ -94,8 +94,10 @@ Public Class Application
 
                 FILE_NAME = lFileName
 
-                Dim lFileStream As New FileStream(FILE_NAME, FileMode.Open, FileAccess.Read, FileShare.None)
-                lFileStream.Close()
+                ' The byte-range lock is what another process sees under Mono; it needs write access.
+                Using lFileStream As New FileStream(FILE_NAME, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                    lFileStream.Lock(0, 1)
+                End Using
             Catch ex As Exception
                 lResult = True
             End Try
@@ -119,15 +121,16 @@ Public Class Application
     End Function
 
     ''' <summary>
-    ''' True keeps RUNNING.txt open with FileShare.None in _fileStream. Other processes detect that
-    ''' held lock in mGetApplicationRunning, so read pApplicationRunning first to make sure the file
+    ''' True keeps RUNNING.txt open with FileShare.None and a byte-range lock in _fileStream. Other
+    ''' processes detect that held lock in mGetApplicationRunning, so read pApplicationRunning first to make sure the file
     ''' exists. False only releases the lock and leaves the file on disk.
     ''' </summary>
     Private Shared Sub mSetApplicationRunning(ByVal iState As Boolean)
         Dim lFileName As String = pApplicationStates & "RUNNING.txt"
         If iState Then
             Try
-                _fileStream = New FileStream(lFileName, FileMode.Open, FileAccess.Read, FileShare.None)
+                _fileStream = New FileStream(lFileName, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                _fileStream.Lock(0, 1)
             Catch ex As Exception
                 Log.mWrite(NEnums.EState.WARNING, "Failed creating mutex of '" & mGetCurrectExecutable() & "'.")
             End Try
