@@ -203,6 +203,39 @@ Public Class ClientTests
     End Sub
 
     <Fact>
+    Public Sub ServerHoldsTheRequest_ConnectGivesFalseAfterTheClientsTimeouts()
+        ' A server that answers GET / but takes every SOAP request and answers nothing until it
+        ' lets go after lHold.
+        Dim lPort = mFreePort()
+        Dim lListener As New HttpListener()
+        lListener.Prefixes.Add("http://127.0.0.1:" & lPort & "/")
+        lListener.Start()
+        Dim lHeld As New List(Of HttpListenerContext)
+        Dim lServe As New Threading.Thread(Sub()
+                                               Try
+                                                   Do
+                                                       Dim lContext = lListener.GetContext()
+                                                       If lContext.Request.HttpMethod = "GET" Then lContext.Response.Close() Else lHeld.Add(lContext)
+                                                   Loop
+                                               Catch ex As Exception
+                                               End Try
+                                           End Sub) With {.IsBackground = True}
+        lServe.Start()
+        Dim lHold As TimeSpan = TimeSpan.FromSeconds(16)
+        Dim lRelease As New Threading.Timer(Sub(iState) lListener.Close(), Nothing, lHold, Threading.Timeout.InfiniteTimeSpan)
+        Dim lClient = mClient(lPort)
+        lClient.pTimeoutOpen = 2
+        lClient.pTimeoutSend = 2
+        lClient.pTimeoutReceive = 2
+        lClient.pTimeoutClose = 2
+
+        Dim lWatch = Stopwatch.StartNew()
+        Assert.False(lClient.mConnect())
+        Assert.InRange(lWatch.Elapsed, TimeSpan.Zero, TimeSpan.FromTicks(lHold.Ticks \ 2))
+        lRelease.Change(0, Threading.Timeout.Infinite)
+    End Sub
+
+    <Fact>
     Public Sub CallWithoutSession_OpensOneFirst()
         Dim lClient = mClient()
 

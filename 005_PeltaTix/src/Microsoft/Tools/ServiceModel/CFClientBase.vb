@@ -117,8 +117,9 @@ Namespace Microsoft.Tools.ServiceModel
 
             Dim lChannel As IRequestChannel = _factory.CreateChannel(_remoteAddress)
             Try
-                lChannel.Open()
-                Dim lReply As Message = lChannel.Request(lRequest)
+                ' The binding's timeouts are passed on: a factory built from a binding doesn't take them under Mono.
+                lChannel.Open(_binding.OpenTimeout)
+                Dim lReply As Message = lChannel.Request(lRequest, _binding.SendTimeout)
                 If lReply.IsFault Then
                     Dim lFault As MessageFault = MessageFault.CreateFault(lReply, Integer.MaxValue)
                     Throw New CFFaultException(lFault.Reason.GetMatchingTranslation().Text)
