@@ -59,7 +59,7 @@ Public Class GridviewTests
     End Sub
 
     <Fact>
-    Public Sub Gridview_RowsPastAPage_AreShownOnTheNextPage()
+    Public Sub Gridview_RowsPastAPage_AreShownOnTheNextPage_UpShowsTheEndOfThePageBefore()
         FormsTests.mRunUi(Sub()
                               ' Rows of 40 pixels and a gap of 1: a page (32767 pixels) holds 799 of them.
                               Dim lRecords = Enumerable.Range(1, 800).Select(Function(i) New ControlsRecord(i, CStr(i), i.ToString("0000"))).ToList()
@@ -70,6 +70,11 @@ Public Class GridviewTests
                               Assert.Equal("0800", CType(lGridview.pSelected, ControlsRecord).pDescription)
                               Assert.Equal(1, lTable.pPageCurrent)
                               Assert.Equal({0, 32718, 1, 0}, lTable.pContentRows.Skip(798).SelectMany(Function(r) {r.pPage, r.pRectangle.Y}))
+                              ' Up at the top of a page shows the end of the page before.
+                              ControlsTests.mClick(lTable.Controls.Find("TableFooterUp", True)(0))
+                              Assert.True(ControlsTests.mPumpUntil(Function() lTable.pPageCurrent = 0))
+                              Dim lPanel As Windows.Forms.Panel = lTable.pContent.Parent
+                              Assert.InRange(lTable.pContentRows(798).pRectangle.Bottom + lPanel.AutoScrollPosition.Y, 0, lPanel.Height)
                               lGridview.pSelected = lRecords(0)
                               Assert.Equal(0, lTable.pPageCurrent)
                           End Sub)

@@ -68,7 +68,7 @@ Public Class LicenceTests
     End Sub
 
     <Fact>
-    Public Sub mShowPhoneCode_Step1ShowsInitialCode_Step2RefusesWrongCode_ResultSaysSo()
+    Public Sub mShowPhoneCode_Step1ShowsInitialCode_Step2FocusesFirstBoxAndRefusesWrongCode_ResultSaysSo()
         Dim lFile As String = mNewLicenceFile()
         Dim lSeen As New List(Of String)
         Dim lBefore As String = Nothing
@@ -85,6 +85,8 @@ Public Class LicenceTests
                             lSeen.Add(mFind(iDialog, "wPnlFirstCode").Visible & " " & mFind(iDialog, "wPnlSecondCode").Visible)
                             CType(mFind(iDialog, "wBtnCheck"), Button).mClick(False)
                             lSeen.Add(mFind(iDialog, "wPnlFirstCode").Visible & " " & mFind(iDialog, "wPnlSecondCode").Visible)
+                            ' The caret is in the first box of step 2, for the digits to be typed.
+                            lSeen.Add(mFind(iDialog, "wPhcSecondCode").Controls.Find("_txtField1", True)(0).Focused)
                             ' Step 2 is given back the code of step 1, which is not the vendor's answer.
                             CType(mFind(iDialog, "wPhcSecondCode"), Phonecode).pCode = lFirst.pCode
                             lBefore = mContent(lFile)
@@ -103,7 +105,7 @@ Public Class LicenceTests
             Log.pSettings.pFolder = Nothing
         End Try
 
-        Assert.Equal({"True False", "False True", ValteVio.Language.BRIGHT_LICENCE_SETPHONECODE_FAILED, "True True"}, lSeen)
+        Assert.Equal({"True False", "False True", "True", ValteVio.Language.BRIGHT_LICENCE_SETPHONECODE_FAILED, "True True"}, lSeen)
         Assert.Equal(NTemplates.PhoneCode.EResult.NOKEY, lResult)
         ' The engine knew the code of step 1 as the one it had just made.
         Dim lLog As CyleVo.NModels.File = Log.mRead(Path.Combine(Path.GetDirectoryName(lFile), String.Format("{0:yyyyMMdd}", Date.Now) & ".xml"))

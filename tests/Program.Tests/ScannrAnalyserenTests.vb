@@ -63,6 +63,18 @@ Public Class ScannrAnalyserenTests
     End Sub
 
     <Fact>
+    Public Sub mAnalyse_CountryAsIsoNumber_GivenOrInRfidNumber_UnknownNumberRefused()
+        For Each lResponse As SResponse In {mAnalyse("528", "123456782", EInputMethod.KEYBOARD), mAnalyse(Nothing, "528000123456782", EInputMethod.SCAN)}
+            Assert.True(lResponse.IsValid, lResponse.Remark)
+            Assert.Equal({"NL", "123456782", "5678"}, {lResponse.TagCountry, lResponse.TagNumber, lResponse.TagWorkNumber})
+        Next
+
+        Dim lUnknown As SResponse = mAnalyse("111", "123456782", EInputMethod.KEYBOARD)
+        Assert.False(lUnknown.IsValid)
+        Assert.Equal("111: Country not in country table", lUnknown.Remark)
+    End Sub
+
+    <Fact>
     Public Sub mAnalyse_CountryWithoutCheckRoutine_TakesNumberAsIs()
         Dim lResponse As SResponse = mAnalyse("FR", "1234567890", EInputMethod.KEYBOARD)
 

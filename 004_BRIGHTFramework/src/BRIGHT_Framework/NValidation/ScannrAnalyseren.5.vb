@@ -51,6 +51,18 @@ Namespace BRIGHT_Framework.NValidation
             End If
             Str_Scannr = BS_ExportFilterNietLetterOfGetal(Str_Scannr)
 
+            ' A 15-digit number is an RFID number (ISO 11784): three digits of country, then the
+            ' national number padded with zeros to twelve digits. A country given as its ISO number
+            ' is in front of a typed number (mAnalyseVba puts it there) and becomes its ISO2 code;
+            ' an unknown number stays, to be refused as unknown below.
+            If Str_Scannr Like "###############" Then
+                Str_Land = Left(Str_Scannr, 3)
+                Str_Scannr = Mid(Str_Scannr, 4).TrimStart("0"c)
+            ElseIf In_InputMethod = EInputMethod.KEYBOARD And Str_Land Like "###" And Str_Scannr.StartsWith(Str_Land) Then
+                Str_Scannr = Mid(Str_Scannr, 4)
+            End If
+            If Str_Land Like "###" Then Str_Land = If(BS_DLookup("ISO2", "TblLand", "ISO3Nr = " & Str_Land), Str_Land)
+
             ' Without a country the base report country applies; OVERIG has none to fall back on.
             If Bs_IsNothing(Str_Land) Then
                 If Bs_IsNothing(Str_Meldland) Then

@@ -68,7 +68,7 @@ Public Class Phonecode
         ' While set, a box that loses focus takes it back instead of hiding the keyboard and
         ' raising LostFocus.
         _setFocus = True
-        Focus()
+        _txtField1.Focus()
         _setFocus = False
     End Sub
 

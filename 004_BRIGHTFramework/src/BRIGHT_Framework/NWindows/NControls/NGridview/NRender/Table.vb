@@ -410,11 +410,11 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                         Dim lRowsLast As IList(Of Row) =
                                 (From lRowLast As Row In Me._contentRows
                                  Where lRowLast.pVisible _
-                                 AndAlso lRowLast.pPage = _lastPage
+                                 AndAlso lRowLast.pPage = _pageCurrent
                                  Select lRowLast).ToList()
                         ' Rows on a page are stacked from Y 0 with a 1 pixel gap, so the sum of
-                        ' Height + 1 over the visible rows of _lastPage equals that page's content
-                        ' height. For example, three rows of height 20 give 63.
+                        ' Height + 1 over the visible rows of the page being entered equals that
+                        ' page's content height, its end. For example, three rows of height 20 give 63.
                         If lRowsLast.Count > 0 Then lY = (From lRowLast As Row In lRowsLast Select lRowLast.pRectangle.Height + 1).Sum
                     End If
                 Case False
