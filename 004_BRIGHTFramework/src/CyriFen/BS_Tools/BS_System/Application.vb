@@ -122,8 +122,8 @@ Public Class Application
 
     ''' <summary>
     ''' True keeps RUNNING.txt open with FileShare.None and a byte-range lock in _fileStream. Other
-    ''' processes detect that held lock in mGetApplicationRunning, so read pApplicationRunning first to make sure the file
-    ''' exists. False only releases the lock and leaves the file on disk.
+    ''' processes detect that held lock in mGetApplicationRunning, so read pApplicationRunning first
+    ''' to make sure the file exists. False only releases the lock and leaves the file on disk.
     ''' </summary>
     Private Shared Sub mSetApplicationRunning(ByVal iState As Boolean)
         Dim lFileName As String = pApplicationStates & "RUNNING.txt"
