@@ -28,18 +28,10 @@ Public Class Item
     End Function
 
     ''' <summary>
-    ''' Returns the StackTrace of an exception thrown and caught here.
+    ''' Returns the StackTrace of the current call path, callers included.
     ''' </summary>
     Private Function mGetStack() As String
-        Dim retPath As String = Nothing
-
-        Try
-            Throw New Exception("")
-        Catch ex As Exception
-            retPath = ex.StackTrace
-        End Try
-
-        Return retPath
+        Return New System.Diagnostics.StackTrace(True).ToString()
     End Function
 
 End Class
