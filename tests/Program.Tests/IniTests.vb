@@ -12,10 +12,12 @@ Public Class IniTests
 
     <Fact>
     Public Sub mGet_ReadsKeyOfSection()
-        Dim lPath As String = mNewFile("top=0" & vbCrLf & "[Main]" & vbCrLf & "Server=host=1" & vbCrLf & "[Other]" & vbCrLf & "Server=2" & vbCrLf)
+        Dim lPath As String = mNewFile("top=0" & vbCrLf & "[Main]" & vbCrLf & "Server=host=1" & vbCrLf & "[Other]" & vbCrLf & "Server=2" & vbCrLf & "[Open" & vbCrLf & "Server=3" & vbCrLf)
 
         Assert.Equal("host=1", Ini.mGet(lPath, "Main", "Server"))
         Assert.Null(Ini.mGet(lPath, "Main", "Port"))
+        ' A header without "]" takes the rest of its line as the name.
+        Assert.Equal("3", Ini.mGet(lPath, "Open", "Server"))
         File.Delete(lPath)
     End Sub
 

@@ -102,8 +102,10 @@ Public Class File
 
                 If lLine.StartsWith("[") Then
                     ' Takes the text between "[" and the last "]". For example, "[Main] x" gives
-                    ' "Main".
-                    lSectionName = lLine.Substring(1, lLine.LastIndexOf("]") - 1)
+                    ' "Main". Without a "]" the rest of the line is taken.
+                    Dim lEnd As Integer = lLine.LastIndexOf("]")
+                    If lEnd < 0 Then lEnd = lLine.Length
+                    lSectionName = lLine.Substring(1, lEnd - 1)
                 ElseIf String.IsNullOrEmpty(lSectionName) Then
                     ' Lines before the first section header are ignored.
                     Continue While
