@@ -269,6 +269,14 @@ void *RequestPowerNotifications(void *q, DWORD flags) {
   return i ? q : NULL;
 }
 
+int StopPowerNotifications(void *n) {
+  pthread_mutex_lock(&mx);
+  int i = at(n, QUEUE);
+  if (i) h[i].power = 0;
+  pthread_mutex_unlock(&mx);
+  return i != 0;
+}
+
 int ReadMsgQueue(void *q, unsigned char *buf, DWORD size, DWORD *read, int timeout, DWORD *flags) {
   long long end = now_ms() + timeout;
   pthread_mutex_lock(&mx);
@@ -472,3 +480,5 @@ int CloseHandle(void *o) {
   pthread_mutex_unlock(&mx);
   return ok;
 }
+
+int CloseMsgQueue(void *q) { return CloseHandle(q); }

@@ -25,6 +25,7 @@ Public Class PowerState
     Const POWER_NOTIFY_SUSPEND = &H200000 'System suspend notification
     Const POWER_NOTIFY_RESET = &H800000 'System reset notification
     Dim _queue As IntPtr = IntPtr.Zero 'Power message queue
+    Dim _notifications As IntPtr = IntPtr.Zero 'Power notification registration
     Dim _thread As Threading.Thread = Nothing 'Listen thread
     Dim _done As Boolean = False 'Flag set to true to stop listening
     Public Event POWER_ON()
@@ -36,7 +37,15 @@ Public Class PowerState
     Public Event POWER_RESET()
 
     <DllImport("coredll", EntryPoint:="RequestPowerNotifications", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> _
-    Private Shared Function RequestPowerNotifications(ByVal hMsgQ As IntPtr, ByVal Flags As Long) As IntPtr
+    Private Shared Function RequestPowerNotifications(ByVal hMsgQ As IntPtr, ByVal Flags As Integer) As IntPtr
+    End Function
+
+    <DllImport("coredll", EntryPoint:="StopPowerNotifications", ExactSpelling:=True, SetLastError:=True)> _
+    Private Shared Function StopPowerNotifications(ByVal hNotif As IntPtr) As Boolean
+    End Function
+
+    <DllImport("coredll", EntryPoint:="CloseMsgQueue", ExactSpelling:=True, SetLastError:=True)> _
+    Private Shared Function CloseMsgQueue(ByVal hMsgQ As IntPtr) As Boolean
     End Function
 
     <DllImport("coredll", EntryPoint:="WaitForSingleObject", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> _
@@ -65,7 +74,7 @@ Public Class PowerState
         power_queue_options.dwSize = CType(Marshal.SizeOf(power_queue_options), UInt32)
         _queue = CreateMsgQueue("Power", power_queue_options)
         'Set up power notifications
-        RequestPowerNotifications(_queue, POWER_NOTIFY_ALL)
+        _notifications = RequestPowerNotifications(_queue, POWER_NOTIFY_ALL)
         'Call code to listen on queue and execute proper callbacks on delegate
         _thread = New Threading.Thread(AddressOf mExecute)
         _thread.Priority = Threading.ThreadPriority.Lowest
@@ -79,6 +88,15 @@ Public Class PowerState
     Public Sub Dispose() Implements IDisposable.Dispose
         _done = True
         _thread.Abort()
+        _thread.Join()
+        If _notifications <> IntPtr.Zero Then
+            StopPowerNotifications(_notifications)
+            _notifications = IntPtr.Zero
+        End If
+        If _queue <> IntPtr.Zero Then
+            CloseMsgQueue(_queue)
+            _queue = IntPtr.Zero
+        End If
     End Sub
 
     Private Sub mExecute()
