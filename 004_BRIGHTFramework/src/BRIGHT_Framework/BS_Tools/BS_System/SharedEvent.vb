@@ -104,8 +104,11 @@ Public Class SharedEvent
     ''' Sluit het event af
     ''' </summary>
     Public Sub Dispose() Implements System.IDisposable.Dispose
-        ' The flag is set before the handle closes, so the handler loop stops at its next check.
+        ' The flag is set and the handler loop is waited for before the handle closes.
         _afsluiten = True
+        If _thread IsNot Nothing AndAlso _thread IsNot Threading.Thread.CurrentThread Then
+            _thread.Join()
+        End If
         CloseHandle(_event)
     End Sub
 
@@ -116,8 +119,6 @@ Public Class SharedEvent
             If mEventStatus = 0 And Not _afsluiten Then
                 ' Handlers run on the background polling thread.
                 RaiseEvent HSignaled()
-                ' 2 equals EEventState.RESET. This clears the event after the handlers have run.
-                EventModify(_event, 2)
             End If
         End While
     End Sub
