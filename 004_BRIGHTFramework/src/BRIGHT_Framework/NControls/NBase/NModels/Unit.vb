@@ -27,10 +27,10 @@ Namespace BRIGHT_Framework.NControls.NBase.NModels
         Public Shared Operator +(iUnit1 As Unit, iUnit2 As Unit) As Unit
             Dim iUnit As Unit = Nothing
             With iUnit1
+                iUnit = New Unit(.pType, .pValue)
                 If (.pType = iUnit2.pType) Then
-                    .pValue += iUnit2.pValue
+                    iUnit.pValue += iUnit2.pValue
                 End If
-                iUnit = iUnit1
             End With
             Return iUnit
         End Operator
