@@ -137,9 +137,11 @@ Public Class Monitor
     Public Function mGetResults() As IList(Of Object)
         Dim mResult As IList(Of Object) = New List(Of Object)
 
-        For Each mTaskKeyValuePair In _tasks
-            mResult.Add(mTaskKeyValuePair.Key.pResult)
-        Next
+        SyncLock Me
+            For Each mTaskKeyValuePair In _tasks
+                mResult.Add(mTaskKeyValuePair.Key.pResult)
+            Next
+        End SyncLock
 
         Return mResult
     End Function
