@@ -163,6 +163,7 @@ Public Class ToolsTests
         Assert.Equal("2020-53", lDate.mGetFormatedYearWeek_Iso8601())
         Assert.Equal(New Date(2021, 1, 4), NType.DateTime.mGetDate(2021, 1))
         Assert.Equal(New Date(2020, 12, 28, 13, 5, 9), lDate.mGetWeeknumberFirstDate())
+        Assert.Equal(lDate, lDate.mGetWeeknumberFirstDate(NToolsNExtensionsDateTime.EFirstDayOfWeek.Sunday))
         Assert.Equal(7, lDate.mGetDaynumber())
 
         Assert.Equal(ValteVio.Language.GENERAL_SUNDAY, lDate.mGetNameDay())

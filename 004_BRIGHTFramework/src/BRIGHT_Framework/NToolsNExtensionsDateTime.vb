@@ -112,7 +112,7 @@ Public Module NToolsNExtensionsDateTime
     '1:min (0=zondag)
     '2:max 7
 
-    lReturn = lReturn.AddDays(1 - If(lReturn.DayOfWeek = DayOfWeek.Sunday, 7, CInt(lReturn.DayOfWeek)))
+    lReturn = lReturn.AddDays(1 - Weekday(lReturn, CType(iFirstDayOfWeek, Microsoft.VisualBasic.FirstDayOfWeek)))
 
     Return lReturn
   End Function
