@@ -58,9 +58,11 @@ Namespace BRIGHT_Framework.NWindows.NControls
 
         Private Sub mPaintText(ByVal iEventArgs As System.Windows.Forms.PaintEventArgs)
 
-            For Each iLine As SLine In mGetRectangles(iEventArgs.Graphics)
-                iEventArgs.Graphics.DrawString(iLine.Text, Me.Font, New SolidBrush(Me.ForeColor), iLine.X, iLine.Y)
-            Next
+            Using iBrush As New SolidBrush(Me.ForeColor)
+                For Each iLine As SLine In mGetRectangles(iEventArgs.Graphics)
+                    iEventArgs.Graphics.DrawString(iLine.Text, Me.Font, iBrush, iLine.X, iLine.Y)
+                Next
+            End Using
 
         End Sub
 
@@ -77,14 +79,20 @@ Namespace BRIGHT_Framework.NWindows.NControls
             ' focused. The focus ring only appears over a regular border.
             If _borderColorRegular <> Color.Empty Then
 
-                iEventArgs.Graphics.DrawRectangle(New Pen(_borderColorRegular), 0, 0, Me.Width - 1, Me.Height - 1)
+                Using iPenRegular As New Pen(_borderColorRegular)
+                    iEventArgs.Graphics.DrawRectangle(iPenRegular, 0, 0, Me.Width - 1, Me.Height - 1)
+                End Using
 
                 If Me.Enabled AndAlso Me.Focused AndAlso _borderColorFocus <> Color.Empty Then
                     ' The focus colour overdraws the outer edge, and the lighter line is drawn one
                     ' pixel inside it.
-                    iEventArgs.Graphics.DrawRectangle(New Pen(_borderColorFocus), 0, 0, Me.Width - 1, Me.Height - 1)
+                    Using iPenFocus As New Pen(_borderColorFocus)
+                        iEventArgs.Graphics.DrawRectangle(iPenFocus, 0, 0, Me.Width - 1, Me.Height - 1)
+                    End Using
 
-                    iEventArgs.Graphics.DrawRectangle(New Pen(lDraft), 1, 1, Me.Width - 3, Me.Height - 3)
+                    Using iPenDraft As New Pen(lDraft)
+                        iEventArgs.Graphics.DrawRectangle(iPenDraft, 1, 1, Me.Width - 3, Me.Height - 3)
+                    End Using
                 End If
 
             End If
