@@ -100,8 +100,9 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                 If (_row.IndexOf(Me) <> 0) Then
                     ' Every cell except the first draws a line on its left edge. This gives one
                     ' separator between neighbouring cells.
-                    Dim lPenBorder As New System.Drawing.Pen(System.Drawing.Color.Black)
-                    iGrahpics.DrawLine(lPenBorder, _rectangle.X, _rectangle.Y, _rectangle.X, _rectangle.Y + _rectangle.Height)
+                    Using lPenBorder As New System.Drawing.Pen(System.Drawing.Color.Black)
+                        iGrahpics.DrawLine(lPenBorder, _rectangle.X, _rectangle.Y, _rectangle.X, _rectangle.Y + _rectangle.Height)
+                    End Using
                 End If
 
                 ' Text that is Nothing, or clipped down to nothing, is not drawn.
@@ -118,7 +119,8 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
 #Region "ProtectedInternalMethods"
 
         ''' <summary>
-        ''' Only references are dropped here. The second and later calls do nothing.
+        ''' The paint pen, font and brush are disposed and references are dropped here. The second
+        ''' and later calls do nothing.
         ''' </summary>
         Protected Overridable Overloads Sub Dispose(ByVal iDisposing As Boolean)
             If (Not Me._disposed) Then
@@ -128,8 +130,11 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                     _row = Nothing
                     _column = Nothing
                     _text = Nothing
+                    If Not (_paintBorderPen Is Nothing) Then _paintBorderPen.Dispose()
                     _paintBorderPen = Nothing
+                    If Not (_paintTextFont Is Nothing) Then _paintTextFont.Dispose()
                     _paintTextFont = Nothing
+                    If Not (_paintTextBrush Is Nothing) Then _paintTextBrush.Dispose()
                     _paintTextBrush = Nothing
                     _paintTextPosition = Nothing
                     _paintTextValue = Nothing
@@ -178,6 +183,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                 If (_paintInitialized) Then Return
                 _paintInitialized = True
 
+                If Not (_paintBorderPen Is Nothing) Then _paintBorderPen.Dispose()
                 _paintBorderPen = New System.Drawing.Pen(System.Drawing.Color.Black)
 
                 If Not (_text Is Nothing) Then
@@ -186,8 +192,10 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                     Using lBitmap As New System.Drawing.Bitmap(100, 100)
                         Using lGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(lBitmap)
                             ' The font is fixed and does not follow the control's font.
+                            If Not (_paintTextFont Is Nothing) Then _paintTextFont.Dispose()
                             _paintTextFont = New System.Drawing.Font("Tahoma", 12, System.Drawing.FontStyle.Regular)
 
+                            If Not (_paintTextBrush Is Nothing) Then _paintTextBrush.Dispose()
                             _paintTextBrush = New System.Drawing.SolidBrush(Me.pRow.pFontColor)
 
                             Dim lPaintTextValue As String = Me._text
@@ -195,10 +203,9 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
 
                             Dim lToggle As Boolean = False
                             ' The OrElse makes the body run at least once, so empty text is still
-                            ' measured. The measurement covers the first N characters of the full
-                            ' text, where N is the current length, not the trimmed string itself.
+                            ' measured. The measurement covers the trimmed string itself.
                             Do While (lPaintTextValue.Length > 0 OrElse lSizeFParent.IsEmpty())
-                                lSizeFParent = lGraphics.MeasureString(Me._text.Substring(0, lPaintTextValue.Length), _paintTextFont)
+                                lSizeFParent = lGraphics.MeasureString(lPaintTextValue, _paintTextFont)
                                 If (lSizeFParent.Width <= _rectangle.Width) Then
                                     Exit Do
                                 End If
