@@ -93,6 +93,8 @@ Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
             ' The caption is centred using the measured size. For example, a 40-pixel-wide key
             ' with 10-pixel-wide text draws at x = 15.
             iEventArgs.Graphics.DrawString(Me.Text, font, brush, point.X, point.Y)
+            brush.Dispose()
+            font.Dispose()
 
         End Sub
 
