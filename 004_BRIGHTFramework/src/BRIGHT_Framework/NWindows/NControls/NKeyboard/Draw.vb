@@ -15,18 +15,18 @@ Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
 
         Public Shared Sub FillRoundedRectangle(ByVal graphics As Graphics, ByVal border As Color, ByVal background As Color, ByVal rectangle As Rectangle, ByVal iDiameter As Integer)
 
-            ' Mono has no gdi32: there the same rounded key, right and bottom again taken as
-            ' coordinates, is filled and outlined with System.Drawing.
+            ' Mono has no gdi32: there the same rounded key is filled and outlined with
+            ' System.Drawing.
             If Environment.OSVersion.Platform = PlatformID.Unix Then
-                Using lPath As New Drawing2D.GraphicsPath, lBrush As New SolidBrush(background)
-                    Dim lRight As Integer = rectangle.Width - iDiameter - 1, lBottom As Integer = rectangle.Height - iDiameter - 1
+                Using lPath As New Drawing2D.GraphicsPath, lBrush As New SolidBrush(background), lPen As New Pen(border)
+                    Dim lRight As Integer = rectangle.Right - iDiameter - 1, lBottom As Integer = rectangle.Bottom - iDiameter - 1
                     lPath.AddArc(rectangle.Left, rectangle.Top, iDiameter, iDiameter, 180, 90)
                     lPath.AddArc(lRight, rectangle.Top, iDiameter, iDiameter, 270, 90)
                     lPath.AddArc(lRight, lBottom, iDiameter, iDiameter, 0, 90)
                     lPath.AddArc(rectangle.Left, lBottom, iDiameter, iDiameter, 90, 90)
                     lPath.CloseFigure()
                     graphics.FillPath(lBrush, lPath)
-                    graphics.DrawPath(Pens.Black, lPath)
+                    graphics.DrawPath(lPen, lPath)
                 End Using
                 Return
             End If
@@ -40,15 +40,15 @@ Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
 
                 Dim iSolidBrush As IntPtr = NativeMethods.CreateSolidBrush(ref)
                 Dim pObj As IntPtr = NativeMethods.SelectObject(iHdc, iSolidBrush)
+                Dim iPen As IntPtr = NativeMethods.CreatePen(0, 1, ref1)
+                Dim pPen As IntPtr = NativeMethods.SelectObject(iHdc, iPen)
 
-                NativeMethods.RoundRect(iHdc, rectangle.Left, rectangle.Top, rectangle.Width, rectangle.Height, iDiameter, iDiameter)
-                Dim iSolidBrush1 As IntPtr = NativeMethods.CreateSolidBrush(ref1)
+                NativeMethods.RoundRect(iHdc, rectangle.Left, rectangle.Top, rectangle.Right, rectangle.Bottom, iDiameter, iDiameter)
 
-                NativeMethods.SelectObject(iHdc, iSolidBrush1)
-
+                NativeMethods.SelectObject(iHdc, pPen)
                 NativeMethods.SelectObject(iHdc, pObj)
                 NativeMethods.DeleteObject(iSolidBrush)
-                NativeMethods.DeleteObject(iSolidBrush1)
+                NativeMethods.DeleteObject(iPen)
 
             Finally
 

@@ -35,6 +35,10 @@ Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
         Private Shared Function CreateSolidBrushCE(ByVal crColor As Integer) As IntPtr
         End Function
 
+        <DllImport("coredll", EntryPoint:="CreatePen")> _
+        Private Shared Function CreatePenCE(ByVal fnPenStyle As Integer, ByVal nWidth As Integer, ByVal crColor As Integer) As IntPtr
+        End Function
+
         <DllImport("coredll", EntryPoint:="SelectObject")> _
         Private Shared Function SelectObjectCE(ByVal hdc As IntPtr, ByVal hgdiobj As IntPtr) As IntPtr
         End Function
@@ -57,6 +61,10 @@ Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
 
         <DllImport("gdi32", EntryPoint:="CreateSolidBrush")> _
         Private Shared Function CreateSolidBrushWin(ByVal crColor As Integer) As IntPtr
+        End Function
+
+        <DllImport("gdi32", EntryPoint:="CreatePen")> _
+        Private Shared Function CreatePenWin(ByVal fnPenStyle As Integer, ByVal nWidth As Integer, ByVal crColor As Integer) As IntPtr
         End Function
 
         <DllImport("gdi32", EntryPoint:="SelectObject")> _
@@ -107,6 +115,25 @@ Namespace BRIGHT_Framework.NWindows.NControls.NKeyboard
             Else
 
                 iReturn = CreateSolidBrushWin(crColor)
+
+            End If
+
+            Return iReturn
+        End Function
+
+        ''' <summary>
+        ''' Like a brush, the returned pen belongs to the caller.
+        ''' </summary>
+        Friend Shared Function CreatePen(ByVal fnPenStyle As Integer, ByVal nWidth As Integer, ByVal crColor As Integer) As IntPtr
+            Dim iReturn As IntPtr = IntPtr.Zero
+
+            If Environment.OSVersion.Platform = PlatformID.WinCE Then
+
+                iReturn = CreatePenCE(fnPenStyle, nWidth, crColor)
+
+            Else
+
+                iReturn = CreatePenWin(fnPenStyle, nWidth, crColor)
 
             End If
 
