@@ -59,8 +59,8 @@ Public Class Phonecode
         ' buttons
         _ibnKeyboard.pEnableWait = False
         _ibnClear.pEnableWait = False
-        ' Taken once here; after this the keyboard button and read-only mode decide whether boxes
-        ' show the keyboard on focus.
+        ' Taken here and again whenever pShowKeyboardOnFocus is set; otherwise the keyboard button
+        ' and read-only mode decide whether boxes show the keyboard on focus.
         _showKeyboard = Me.pShowKeyboardOnFocus
     End Sub
 
@@ -77,7 +77,9 @@ Public Class Phonecode
         ' hides both buttons.
         _ibnClear.Visible = pEnableClear
         _ibnKeyboard.Visible = pEnableKeyboard
-        iEventArgs.Graphics.DrawRectangle(New Pen(Color.DarkGray), 0, 0, Me.Width - 1, Me.Height - 1)
+        Using lPen As New Pen(Color.DarkGray)
+            iEventArgs.Graphics.DrawRectangle(lPen, 0, 0, Me.Width - 1, Me.Height - 1)
+        End Using
         BackColor = Color.White
         MyBase.OnPaint(iEventArgs)
     End Sub
@@ -168,7 +170,7 @@ Public Class Phonecode
         ' navigation.
         lControl = _txtFields.Where(Function(q) (iNextValue AndAlso q.TabIndex = iField.TabIndex + 1) OrElse (Not iNextValue AndAlso q.TabIndex = iField.TabIndex - 1)).FirstOrDefault
         If lControl IsNot Nothing Then lControl.Focus()
-        If lControl Is Nothing Then mGetForm.SelectNextControl(iField, iNextValue, True, True, False)
+        If lControl Is Nothing AndAlso mGetForm() IsNot Nothing Then mGetForm.SelectNextControl(iField, iNextValue, True, True, False)
     End Sub
 
     Private Function mGetForm() As NForms.Form
@@ -313,6 +315,7 @@ Public Class Phonecode
         End Get
         Set(ByVal iValue As Boolean)
             _showKeyboardOnFocus = iValue
+            _showKeyboard = Me.pShowKeyboardOnFocus
         End Set
     End Property
 
