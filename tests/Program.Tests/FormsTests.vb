@@ -125,6 +125,11 @@ Public Class FormsTests
                    Assert.Equal(NTemplates.Message.EResult.NOTSET, lResult)
                    Assert.InRange(lWatch.ElapsedMilliseconds, 300, 20000)
                    Assert.False(Handler.mGetForm(Of NTemplates.Message)().Visible)
+
+                   ' A first Yes of two, then the timeout: not confirmed.
+                   mLater(Sub() CType(mFind(Handler.mGetForm(Of NTemplates.Message)(), "wBtnYes"), BRIGHT_Framework.NWindows.NControls.Button).mClick())
+                   lResult = lForm.mMessage(NTemplates.Message.EMode.CONFIRMATION_DOUBLE, "Delete?", 1500, True)
+                   Assert.Equal(NTemplates.Message.EResult.NOTSET, lResult)
                End Sub)
     End Sub
 

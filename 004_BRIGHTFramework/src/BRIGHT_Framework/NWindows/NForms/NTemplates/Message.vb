@@ -97,6 +97,7 @@ Namespace BRIGHT_Framework.NWindows.NForms.NTemplates
                         Me.wBtnYes.Dock = Windows.Forms.DockStyle.Left
                         Me.wBtnNo.Dock = Windows.Forms.DockStyle.Right
                         Me._double = True
+                        Me._result = EResult.NOTSET
                     Else
                         _form.Close()
                     End If
@@ -129,6 +130,13 @@ Namespace BRIGHT_Framework.NWindows.NForms.NTemplates
 
 
         Private WithEvents _timeoutcloseTimer As Threading.Timer
+
+        Private Sub hOnClosed(ByVal iSender As Object, ByVal iEventArgs As EventArgs) Handles Me.Closed
+            If Me._timeoutcloseTimer IsNot Nothing Then
+                Me._timeoutcloseTimer.Dispose()
+                Me._timeoutcloseTimer = Nothing
+            End If
+        End Sub
 
         ''' <summary>
         ''' This copies the previous form's window settings so the dialog covers it. Any exception,
