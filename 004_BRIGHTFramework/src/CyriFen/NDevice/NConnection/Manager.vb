@@ -29,6 +29,8 @@ Public Class Manager
     Private Shared _dialup As RasEntry
     Private Shared _connectionManagerGPRS As ConnectionManager
     Private Shared _disconnectPhoneTimer As System.Threading.Timer
+    Private Shared ReadOnly _disconnectPhoneLock As New Object
+    Private Shared _disconnectPhoneToken As Object
 #End Region
 
 #Region "Properties"
@@ -275,11 +277,13 @@ Public Class Manager
     ''' OFF, and a repeated OFF call restart the delay.
     ''' </summary>
     Public Shared Sub mTurnPhone(iState As EState, Optional iTimeOutTurnOff As Boolean = True, Optional iWaitTillConnected As Boolean = True)
+        SyncLock _disconnectPhoneLock
         'Delete current timer
         If _disconnectPhoneTimer Is Nothing = False Then
 
             _disconnectPhoneTimer.Dispose()
             _disconnectPhoneTimer = Nothing
+            _disconnectPhoneToken = Nothing
 
         End If
 
@@ -287,7 +291,8 @@ Public Class Manager
 
             ' The turn-off is deferred by 5 * 60 * 1000 = 300000 ms. A period of -1 makes the
             ' timer fire only once.
-            _disconnectPhoneTimer = New System.Threading.Timer(AddressOf hOnPhoneTurnOff, Nothing, TIMEOUT_PHONE_DISCONNECT * 60 * 1000, -1)
+            _disconnectPhoneToken = New Object
+            _disconnectPhoneTimer = New System.Threading.Timer(AddressOf hOnPhoneTurnOff, _disconnectPhoneToken, TIMEOUT_PHONE_DISCONNECT * 60 * 1000, -1)
 
         Else
 
@@ -297,9 +302,11 @@ Public Class Manager
                 Dim lCurrentUser As RegistryKey = Registry.CurrentUser
                 Dim lKey1 As RegistryKey = lCurrentUser.OpenSubKey("ControlPanel\Notifications\{8ddf46e7-56ed-4750-9e58-afc6ce486d03}", True)
                 lKey1.SetValue("Options", 0)
+                lKey1.Close()
 
                 Dim lKey2 As RegistryKey = lCurrentUser.OpenSubKey("ControlPanel\Notifications\{8ddf46e8-56ed-4750-9e58-afc6ce486d03}", True)
                 lKey2.SetValue("Options", 0)
+                lKey2.Close()
             Catch ex As Exception
 
             End Try
@@ -348,6 +355,7 @@ Public Class Manager
             End Try
 
         End If
+        End SyncLock
 
     End Sub
 
@@ -360,9 +368,11 @@ Public Class Manager
             Dim lCurrentUser As RegistryKey = Registry.CurrentUser
             Dim lKey1 As RegistryKey = lCurrentUser.OpenSubKey("ControlPanel\Notifications\{8ddf46e7-56ed-4750-9e58-afc6ce486d03}", True)
             lKey1.SetValue("Options", 0)
+            lKey1.Close()
 
             Dim lKey2 As RegistryKey = lCurrentUser.OpenSubKey("ControlPanel\Notifications\{8ddf46e8-56ed-4750-9e58-afc6ce486d03}", True)
             lKey2.SetValue("Options", 0)
+            lKey2.Close()
         Catch ex As Exception
 
         End Try
@@ -752,7 +762,11 @@ Public Class Manager
     ''' </summary>
     Private Shared Sub hOnPhoneTurnOff(iState As Object)
 
-        mTurnPhone(EState.OFF, False)
+        SyncLock _disconnectPhoneLock
+            If iState Is _disconnectPhoneToken Then
+                mTurnPhone(EState.OFF, False)
+            End If
+        End SyncLock
 
     End Sub
 #End Region
