@@ -1,16 +1,13 @@
-/* Stand-in for the modem lines and serial settings of a serial port pair (a null-modem driver such
- * as tty0tty, which can't be had here). A pseudo-terminal pair made with socat carries the bytes,
- * but the kernel's pty answers ENOTTY to the modem-line and serial-info ioctls, which Mono's
- * SerialPort calls on Open (DTR/RTS, and a custom baud rate such as the printers' 9200). Preloaded
- * (LD_PRELOAD=libserialpair.so, which tests/Program.Tests/Program.Tests.vbproj sets for its tests),
- * it answers those ioctls on a pty: the modem lines keep what is set, the serial info is accepted.
- * Every other call goes to the system's ioctl unchanged. */
+/* Stand-in for the modem lines of a serial port pair (a null-modem driver such as tty0tty, which
+ * can't be had here). A pseudo-terminal pair made with socat carries the bytes, but the kernel's
+ * pty answers ENOTTY to the modem-line ioctls, which Mono's SerialPort calls on Open (DTR/RTS).
+ * Preloaded (LD_PRELOAD=libserialpair.so, which tests/Program.Tests/Program.Tests.vbproj sets for
+ * its tests), it answers those ioctls on a pty: the modem lines keep what is set. Every other call
+ * goes to the system's ioctl unchanged. */
 #define _GNU_SOURCE
 #include <dlfcn.h>
 #include <errno.h>
-#include <linux/serial.h>
 #include <stdarg.h>
-#include <string.h>
 #include <sys/ioctl.h>
 #include <sys/stat.h>
 #include <sys/sysmacros.h>
@@ -39,8 +36,6 @@ int ioctl(int fd, unsigned long request, ...) {
     case TIOCMSET: lines[fd] = *(int *)arg; return 0;
     case TIOCMBIS: lines[fd] |= *(int *)arg; return 0;
     case TIOCMBIC: lines[fd] &= ~*(int *)arg; return 0;
-    case TIOCGSERIAL: memset(arg, 0, sizeof(struct serial_struct)); return 0;
-    case TIOCSSERIAL: return 0;
     }
   }
   return r;

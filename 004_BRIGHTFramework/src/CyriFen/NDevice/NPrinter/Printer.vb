@@ -19,12 +19,12 @@ Public MustInherit Class Printer
         Try
             Manager.mTurnBluetoothOpenNetCf(Manager.EState.ON)
             ' Create a new SerialPort object
-            _serialPort = New SerialPort(_serialPortName, 9200, Parity.None, 8, StopBits.One)
+            _serialPort = New SerialPort(_serialPortName, 9600, Parity.None, 8, StopBits.One)
             _serialPort.DtrEnable = True
+            _serialPort.RtsEnable = True
             _serialPort.Handshake = Handshake.RequestToSendXOnXOff
             _serialPort.WriteTimeout = 20000
             _serialPort.WriteBufferSize = 1
-            _serialPort.RtsEnable = True
             _serialPort.Encoding = Encoding.ASCII
             _serialPort.Open()
             _serialStream = New StreamWriter(_serialPort.BaseStream, Encoding.GetEncoding("437"))
@@ -63,12 +63,13 @@ Public MustInherit Class Printer
                     mWriteLine(line)
                 Next
             Next
-            mPrint = True
             _windowState.mSetStateSub(Nothing, -1)
             _windowState.mSetStateMain(Language.BRIGHT_PRINT_FINISHEDPRINTING & "..", 100)
             System.Threading.Thread.Sleep(100)
+            Return True
         Catch ex As Exception
             _windowState.mSetStateMain(Language.BRIGHT_PRINT_ERRORWHILEPRINTING & "..", 50)
+            Return False
         Finally
             Try
                 If _serialStream IsNot Nothing Then _serialStream.Close()
