@@ -236,8 +236,12 @@ Namespace BRIGHT_Framework.NWindows.NControls
 
                 ' Clearing to the parent's colour first makes the padding strip match the
                 ' surroundings.
-                iGraphics.FillRectangle(New SolidBrush(Me.Parent.BackColor), 0, 0, Me.Width, Me.Height)
-                iGraphics.FillRectangle(New SolidBrush(vUntilColor), Me._padding, Me._padding, Me.Width - vBorder, Me.Height - vBorder)
+                Using vParentBrush As New SolidBrush(Me.Parent.BackColor)
+                    iGraphics.FillRectangle(vParentBrush, 0, 0, Me.Width, Me.Height)
+                End Using
+                Using vUntilBrush As New SolidBrush(vUntilColor)
+                    iGraphics.FillRectangle(vUntilBrush, Me._padding, Me._padding, Me.Width - vBorder, Me.Height - vBorder)
+                End Using
                 Gradient.mFill(iGraphics, New Rectangle(Me._padding, Me._padding, Me.Width - vBorder, Me.Height - vBorder), vFromColor, vUntilColor)
             Catch vException As Exception
 
@@ -280,10 +284,11 @@ Namespace BRIGHT_Framework.NWindows.NControls
                 vRectangle.Y = Me._padding + (vMaxHeight - vRectangle.Height) / 2
             End If
 
-            Dim vImageAttributes As New ImageAttributes
-            ' Pixels whose colour equals Color.Transparent are not drawn.
-            vImageAttributes.SetColorKey(Color.Transparent, Color.Transparent)
-            iGraphics.DrawImage(vImage, vRectangle, 0, 0, vImage.Width, vImage.Height, GraphicsUnit.Pixel, vImageAttributes)
+            Using vImageAttributes As New ImageAttributes
+                ' Pixels whose colour equals Color.Transparent are not drawn.
+                vImageAttributes.SetColorKey(Color.Transparent, Color.Transparent)
+                iGraphics.DrawImage(vImage, vRectangle, 0, 0, vImage.Width, vImage.Height, GraphicsUnit.Pixel, vImageAttributes)
+            End Using
         End Sub
 
         ''' <summary>
@@ -295,8 +300,12 @@ Namespace BRIGHT_Framework.NWindows.NControls
                 Return
             End If
 
+            If Me._brush IsNot Nothing Then
+                Me._brush.Dispose()
+            End If
             Me._brush = New SolidBrush(Me.ForeColor)
             If Me.Enabled = False Then
+                Me._brush.Dispose()
                 Me._brush = New SolidBrush(Color.Gray)
             End If
 
@@ -318,13 +327,14 @@ Namespace BRIGHT_Framework.NWindows.NControls
             End If
 
             Dim vUntilColor As Color = Me.mGetBackgroundUntil()
-            Dim vPen As New Pen(vUntilColor)
-            ' DrawRectangle covers width + 1 pixels. Subtracting 1 puts the right edge at Width -
-            ' 1 - padding; subtracting 2 when the shadow is on leaves that last column and row for
-            ' the shadow lines.
-            Dim vBorder As Integer = If(Me._shadowEnabled = True, 2, 1)
-            vBorder += Me._padding * 2
-            iGraphics.DrawRectangle(vPen, Me._padding, Me._padding, Me.Width - vBorder, Me.Height - vBorder)
+            Using vPen As New Pen(vUntilColor)
+                ' DrawRectangle covers width + 1 pixels. Subtracting 1 puts the right edge at Width -
+                ' 1 - padding; subtracting 2 when the shadow is on leaves that last column and row for
+                ' the shadow lines.
+                Dim vBorder As Integer = If(Me._shadowEnabled = True, 2, 1)
+                vBorder += Me._padding * 2
+                iGraphics.DrawRectangle(vPen, Me._padding, Me._padding, Me.Width - vBorder, Me.Height - vBorder)
+            End Using
         End Sub
 
         Private Sub mDrawShadow(ByVal iGraphics As Graphics)
@@ -336,9 +346,10 @@ Namespace BRIGHT_Framework.NWindows.NControls
             ' The shadow is the end colour at 90%; for example (200, 214, 230) becomes (180, 193,
             ' 207). It fills the right column and bottom row inside the padding, starting one
             ' pixel past the top and left.
-            Dim vPen As New Pen(Me.mGetColor(vUntilColor, 0.9D))
-            iGraphics.DrawLine(vPen, Me.Width - Me._padding - 1, Me._padding + 1, Me.Width - Me._padding - 1, Me.Height - Me._padding - 1)
-            iGraphics.DrawLine(vPen, Me._padding + 1, Me.Height - Me._padding - 1, Me.Width - Me._padding - 1, Me.Height - Me._padding - 1)
+            Using vPen As New Pen(Me.mGetColor(vUntilColor, 0.9D))
+                iGraphics.DrawLine(vPen, Me.Width - Me._padding - 1, Me._padding + 1, Me.Width - Me._padding - 1, Me.Height - Me._padding - 1)
+                iGraphics.DrawLine(vPen, Me._padding + 1, Me.Height - Me._padding - 1, Me.Width - Me._padding - 1, Me.Height - Me._padding - 1)
+            End Using
         End Sub
 
         ''' <summary>
