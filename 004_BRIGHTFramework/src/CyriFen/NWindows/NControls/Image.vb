@@ -82,6 +82,7 @@ Namespace BRIGHT_Framework.NWindows.NControls
                 xImageAttributes.SetColorKey(Color.Transparent, Color.Transparent)
             End If
             iGraphics.DrawImage(xImage, xBoundsRect, 0, 0, xImage.Width, xImage.Height, GraphicsUnit.Pixel, xImageAttributes)
+            xImageAttributes.Dispose()
         End Sub
 
         '*******************************************************************************
@@ -98,6 +99,9 @@ Namespace BRIGHT_Framework.NWindows.NControls
             Dim xRatioWidth As Decimal = iDesWidth / iOrgWidth
             xRet.Width = iDesWidth
             xRet.Height = (iOrgHeight * xRatioWidth)
+            If (xRet.Height = 0) Then
+                Return xRet
+            End If
             'adjust sizes if to high.
             xRatioHeight = iDesHeight / xRet.Height
             ' Only when the width-fitted height overflows is the size shrunk again by the height
