@@ -35,6 +35,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NChoice
     Private Sub hOnSelect(ByVal sender As Object, ByVal e As System.EventArgs) Handles wDgrOverview.DoubleClick, wBtnSelect.Click
       ' The grid is bound to the same list, so the row index is the list position. mSetItem raises
       ' eChanged.
+      If wDgrOverview.CurrentRowIndex < 0 Then Exit Sub
       _choice.mSetItem(_choice.pDataSource(wDgrOverview.CurrentRowIndex))
       mGoTo(_choice.pForm, True, False)
     End Sub
