@@ -346,7 +346,7 @@ Partial Public Class Form
                 ' This path skips mShow, so mOnInit, mOnLoad and mLoadFocus do not run and
                 ' pPrevious is not updated on the target.
                 iForm.Show()
-                Me.mOnUnload(Me)
+                Me.mOnUnload(iForm)
                 iForm.BringToFront()
                 iForm.Focus()
             Else
@@ -447,7 +447,7 @@ Partial Public Class Form
         Dim HeaderTextSize As SizeF = Nothing
         ' MeasureString needs a Graphics, and a throwaway bitmap supplies one without a painted
         ' surface.
-        Using gfx As Graphics = Graphics.FromImage(New Bitmap(100, 100))
+        Using bmp As New Bitmap(100, 100), gfx As Graphics = Graphics.FromImage(bmp)
             HeaderTextSize = gfx.MeasureString(_headerTitle, Me.wLblHeaderTitle.Font)
         End Using
         Dim Location As New Point(0, 0)
