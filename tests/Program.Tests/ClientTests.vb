@@ -76,9 +76,12 @@ Public Class ClientTests
     <Fact>
     Public Sub Session_IsAvailable_Connect_Disconnect()
         Dim lClient = mClient()
+        Dim lOpened As String = Nothing
+        AddHandler lClient.SessionOpen, Sub(iSessionGUID) lOpened = iSessionGUID
 
         Assert.True(lClient.mIsAvailable())
         Assert.True(lClient.mConnect())
+        Assert.True(Guid.TryParse(lOpened, Nothing))
         Assert.True(lClient.pIsConnected)
         Assert.True(Guid.TryParse(lClient.pClientGUID, Nothing))
         Assert.True(lClient.mDisconnect())

@@ -82,6 +82,7 @@ Namespace NCommunication
 						' prevent this messy situation.
 						Me._clientGUID = response.pClientGUID
 						_return = True
+						RaiseEvent SessionOpen(Me._sessionGUID)
 					End If
 				End Using
 			Catch ex As Exception
