@@ -96,6 +96,7 @@ Public Class State
         ' Drawing
         iGraphics.DrawImage(stateImage, destination, 0, 0, stateImage.Width, stateImage.Height, GraphicsUnit.Pixel, imageAttributes)
         stateImage.Dispose()
+        imageAttributes.Dispose()
     End Sub
 
     ''' <summary>
@@ -117,7 +118,9 @@ Public Class State
 
         '
         ' Drawing
-        iGraphics.DrawString(_title, Me.Font, New SolidBrush(Me.ForeColor), Height + 15 + _marginLeft, (Height - titleSize.Height) / 2)
+        Using titleBrush As New SolidBrush(Me.ForeColor)
+            iGraphics.DrawString(_title, Me.Font, titleBrush, Height + 15 + _marginLeft, (Height - titleSize.Height) / 2)
+        End Using
     End Sub
 
     Private Delegate Sub dRefresh()
