@@ -114,6 +114,18 @@ Public Class ObriRioTests
     End Sub
 
     <Fact>
+    Public Sub Exchange_SetWithoutCommand_DownloadsFilesUnderTheirOwnNames()
+        File.WriteAllText(APPLICATION_FOLDER & "In\Imp_CommOk0042.dat", "ok")
+        File.WriteAllText(APPLICATION_FOLDER & "In\Imp_Items0042.dat", "items")
+        File.WriteAllText(APPLICATION_FOLDER & "Out\Exp_DeviceOk.dat", "")
+        File.WriteAllText(Path.Combine(_folder, "ToClient", "Exp_Items0042.dat"), "from the server")
+
+        Assert.Equal("1", mRun({"127.0.0.1", _port.ToString()}))
+
+        Assert.Equal("from the server", File.ReadAllText(APPLICATION_FOLDER & "Out\Exp_Items0042.dat"))
+    End Sub
+
+    <Fact>
     Public Sub Diagnostic_ShowsEachCheck_ServerAndServicePass()
         Assert.Equal("1", mRun({"127.0.0.1", _port.ToString(), "Diagnostic"}))
 

@@ -250,7 +250,7 @@ Public Class Exchange
             ' non-zero, so the file is saved as "Exp_Items.dat".
             Dim stripPath = Val(fileName.Substring(fileName.ToLower.LastIndexOf(".dat") - 4, 4))
 
-            If stripPath <> 0 Then
+            If stripPath <> 0 AndAlso Not _setName Is Nothing Then
                 toPath = Settings.pDirectoryToClient + "\" + fileName.Replace(_setName, "") 'Verwijder setnummer uit de naam van hoofdbestanden.
             End If
 
