@@ -71,7 +71,9 @@ Public Class General
         Call Log.mWrite(CyleVo.NEnums.EState.WARNING, "Process is canceled.")
         ' Recording cancel as an exception makes every later mExecute call with the default skip
         ' flag mark its step FAILED without running it.
-        _exceptions.Add(New Exception("Process canceled"))
+        SyncLock _exceptions
+            _exceptions.Add(New Exception("Process canceled"))
+        End SyncLock
         _cancel = True
         If _thread IsNot Nothing Then
             Try
@@ -136,7 +138,9 @@ Public Class General
             iState.pState = EState.COMPLETED
         Catch ex As Exception
             iState.pState = EState.FAILED
-            _exceptions.Add(ex)
+            SyncLock _exceptions
+                _exceptions.Add(ex)
+            End SyncLock
         End Try
     End Sub
 
@@ -197,7 +201,9 @@ Public Class General
             mRoutine()
         Catch ex As Exception
             ' The failure is logged, not rethrown, and the thread ends.
-            _exceptions.Add(ex)
+            SyncLock _exceptions
+                _exceptions.Add(ex)
+            End SyncLock
             Log.mWrite(CyleVo.NEnums.EState.FAILED, ex)
         End Try
     End Sub
