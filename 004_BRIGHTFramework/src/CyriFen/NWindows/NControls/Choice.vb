@@ -158,7 +158,9 @@ Namespace BRIGHT_Framework.NWindows.NControls
 
       MyBase.OnPaint(iEventArgs)
       ' Frames the text field row, including both buttons, below the label.
-      iEventArgs.Graphics.DrawRectangle(New Pen(Color.DarkGray), 0, _lblField.Height, Me.Width - 1, _txtField.Height + 2)
+      Using lPen As New Pen(Color.DarkGray)
+        iEventArgs.Graphics.DrawRectangle(lPen, 0, _lblField.Height, Me.Width - 1, _txtField.Height + 2)
+      End Using
     End Sub
 #End Region
 

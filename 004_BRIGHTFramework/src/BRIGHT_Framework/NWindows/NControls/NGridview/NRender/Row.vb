@@ -185,9 +185,10 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                 If Not (mIsInRange()) Then Return
 
                 ' Line
-                Dim lPenBorder As New System.Drawing.Pen(System.Drawing.Color.Black)
-                ' Bottom border of the row.
-                iGrahpics.DrawLine(lPenBorder, _rectangle.X, _rectangle.Y + _rectangle.Height, _rectangle.X + _rectangle.Width, _rectangle.Y + _rectangle.Height)
+                Using lPenBorder As New System.Drawing.Pen(System.Drawing.Color.Black)
+                    ' Bottom border of the row.
+                    iGrahpics.DrawLine(lPenBorder, _rectangle.X, _rectangle.Y + _rectangle.Height, _rectangle.X + _rectangle.Width, _rectangle.Y + _rectangle.Height)
+                End Using
 
                 ' Background - Calculate 
                 If (_type = NEnums.ERowType.RECORD) Then
@@ -202,7 +203,9 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                 End If
 
                 ' Background - Paint 
-                iGrahpics.FillRectangle(New System.Drawing.SolidBrush(_backgroundColor), _rectangle)
+                Using lSolidBrushBackground As New System.Drawing.SolidBrush(_backgroundColor)
+                    iGrahpics.FillRectangle(lSolidBrushBackground, _rectangle)
+                End Using
 
                 ' Text 
                 If ((_type = NEnums.ERowType.RECORD) AndAlso (_object Is Nothing)) Then
@@ -211,7 +214,7 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
 
                     Dim lSolidBrush As New System.Drawing.SolidBrush(System.Drawing.Color.LightGray())
                     ' Black is used when the empty record is itself the selected one.
-                    If (_table.pGridview.pSelected(True) Is _object) Then lSolidBrush = New System.Drawing.SolidBrush(System.Drawing.Color.Black())
+                    If (_table.pGridview.pSelected(True) Is _object) Then lSolidBrush.Color = System.Drawing.Color.Black()
 
                     ' Characters are removed from the end until the text fits the row width. The
                     ' leading space keeps the text off the left edge.
@@ -223,6 +226,8 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
                     lText = lText.Substring(0, lTextIterator)
 
                     iGrahpics.DrawString(lText, lFont, lSolidBrush, Me._rectangle.X, Me._rectangle.Y)
+                    lSolidBrush.Dispose()
+                    lFont.Dispose()
                 End If
 
                 ' Cells
