@@ -92,9 +92,9 @@ Public Class SharedEvent
     ''' </summary>
     Public Sub mRaise()
         If _event <> IntPtr.Zero Then
-            ' 3 equals EEventState.SET. Because the event is auto-reset, one waiting instance is
-            ' released per set, so with several listeners only one of them gets HSignaled.
-            EventModify(_event, 3)
+            ' Because the event is auto-reset, one waiting instance is released per set, so with
+            ' several listeners only one of them gets HSignaled.
+            EventModify(_event, EEventState.SET)
         End If
     End Sub
 
