@@ -170,7 +170,7 @@ Public Class Phonecode
         ' navigation.
         lControl = _txtFields.Where(Function(q) (iNextValue AndAlso q.TabIndex = iField.TabIndex + 1) OrElse (Not iNextValue AndAlso q.TabIndex = iField.TabIndex - 1)).FirstOrDefault
         If lControl IsNot Nothing Then lControl.Focus()
-        If lControl Is Nothing AndAlso mGetForm() IsNot Nothing Then mGetForm.SelectNextControl(iField, iNextValue, True, True, False)
+        If lControl Is Nothing Then mGetForm()?.SelectNextControl(iField, iNextValue, True, True, False)
     End Sub
 
     Private Function mGetForm() As NForms.Form
