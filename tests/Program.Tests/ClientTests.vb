@@ -200,6 +200,8 @@ Public Class ClientTests
         Assert.Null(lClient.mGetRequests(Nothing))
         Assert.Empty(lClient.mGetPrintDevices())
         Assert.False(lClient.pIsConnected)
+        ' A host name that resolves to no address is kept, so the client is still made.
+        Assert.False(New Client("no-such-host.invalid", _port, "user", "secret", Nothing, "dealer", "licence", "product", "1.0").mIsAvailable())
 
         Dim lDayFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Log", String.Format("{0:yyyyMMdd}", Date.Now) & ".xml")
         Assert.Contains(Log.mRead(lDayFile).pItems, Function(i) i.pState = NEnums.EState.FAILED AndAlso i.pMessage = "Failed connecting to the server" AndAlso i.pDateTime >= lStart.AddSeconds(-1))

@@ -86,9 +86,10 @@ Public Class Connection
             If _serverSSL.HasValue Then Exit Sub
 
             'determine whether url instead of ipaddress was used
-            ' - then resolve the ip address and retry to get ssl
+            ' - then resolve the ip address and retry to get ssl; a name that resolves to no ipv4
+            '   address is kept
             If Not Regex.Match(_serverAddress, REGEX_IPADDRESS).Success Then
-                _serverAddress = mGetIP(_serverAddress)
+                _serverAddress = If(mGetIP(_serverAddress), _serverAddress)
                 _serverSSL = mGetSSL(_serverAddress, _serverPort)
             End If
 
