@@ -197,7 +197,8 @@ Public Class Gridview
     Private Sub mInitTable()
         ' The table is built only when none exists. Columns are applied from the highest order
         ' serial number down, and each OrderBy keeps the existing order of equal keys, so the
-        ' lowest serial number ends up as the main sort key. A rebuild also clears the filter.
+        ' lowest serial number ends up as the main sort key; without a data source nothing is
+        ' sorted. A rebuild also clears the filter.
         If _table Is Nothing Then
             'Clear
             Me.Controls.Clear()
@@ -206,7 +207,7 @@ Public Class Gridview
             _lastFilter = Nothing
 
             'Apply orders
-            Dim fieldsArray = _columns.Where(Function(q) q.pRecordOrderBySerialno.HasValue).OrderByDescending(Function(q) q.pRecordOrderBySerialno.Value).Select(Function(q) q).ToArray()
+            Dim fieldsArray = _columns.Where(Function(q) _dataSource IsNot Nothing AndAlso q.pRecordOrderBySerialno.HasValue).OrderByDescending(Function(q) q.pRecordOrderBySerialno.Value).Select(Function(q) q).ToArray()
 
             'Apply orders
             For Each field As NModels.Column In fieldsArray
@@ -281,7 +282,7 @@ Public Class Gridview
             'Set
             If _dataSource IsNot Nothing Then
                 'Searc first selectable
-                _selected = _dataSource.Cast(Of Object).Where(Function(q) q.Equals(_selected)).Select(Function(q) q).FirstOrDefault()
+                _selected = _dataSource.Cast(Of Object).Where(Function(q) q IsNot Nothing AndAlso q.Equals(_selected)).Select(Function(q) q).FirstOrDefault()
             Else
                 'Clear
                 _selected = Nothing
