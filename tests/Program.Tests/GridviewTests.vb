@@ -55,6 +55,14 @@ Public Class GridviewTests
                               ControlsTests.mClick(lTable.pContent, 20, lTable.pContentRows(2).pRectangle.Y + 5)
                               Assert.True(ControlsTests.mPumpUntil(Function() lSelected.Count = 2))
                               Assert.Equal({"Cow", "Piglet"}, lSelected)
+
+                              ' A new source with an empty item keeps the selected record; with no source the
+                              ' table holds just the row of no record.
+                              lGridview.pDataSource = New List(Of ControlsRecord) From {Nothing, lRecords(2)}
+                              Assert.Same(lRecords(2), lGridview.pSelected)
+                              lGridview.pDataSource = Nothing
+                              lGridview.pShowNone = True
+                              Assert.Equal(1, CType(lGridview.Controls(0), NRender.Table).pContentRows.Count)
                           End Sub)
     End Sub
 
@@ -70,6 +78,12 @@ Public Class GridviewTests
                               Assert.Equal("0800", CType(lGridview.pSelected, ControlsRecord).pDescription)
                               Assert.Equal(1, lTable.pPageCurrent)
                               Assert.Equal({0, 32718, 1, 0}, lTable.pContentRows.Skip(798).SelectMany(Function(r) {r.pPage, r.pRectangle.Y}))
+                              ' A click hits the row of the page shown, not the one at that height on page 0.
+                              Dim lClicked As String = Nothing
+                              AddHandler lGridview.eSelected, Sub() lClicked = CType(lGridview.pSelected, ControlsRecord).pDescription
+                              ControlsTests.mClick(lTable.pContent, 20, 5)
+                              Assert.True(ControlsTests.mPumpUntil(Function() lClicked IsNot Nothing))
+                              Assert.Equal("0800", lClicked)
                               ' Up at the top of a page shows the end of the page before.
                               ControlsTests.mClick(lTable.Controls.Find("TableFooterUp", True)(0))
                               Assert.True(ControlsTests.mPumpUntil(Function() lTable.pPageCurrent = 0))

@@ -514,13 +514,15 @@ Namespace BRIGHT_Framework.NWindows.NControls.NGridview.NRender
             End If
 
             For Each lRow As Row In lRows
-                If Not lRow.pVisible Then Continue For
+                ' Content rows of other pages share the Y range of the current page, so they
+                ' are skipped.
+                If Not lRow.pVisible OrElse (iSender IsNot Me._header AndAlso lRow.pPage <> Me._pageCurrent) Then Continue For
 
                 lRectangle = lRow.pRectangle
                 lRectangle.X += lLocation.X
                 lRectangle.Y += lLocation.Y
-                ' The first visible row in list order that contains the point is returned; rows
-                ' are not filtered by page. Nothing is returned when no row contains the point.
+                ' The first visible row in list order that contains the point is returned. Nothing
+                ' is returned when no row contains the point.
                 If Not lRectangle.Contains(iX, iY) Then Continue For
                 lReturn = lRow
 
