@@ -19,6 +19,7 @@ Public Class RFID : Inherits Scanner
     Private _currentScanning As Boolean = False
     Private _form As Windows.Forms.Form = Nothing
     Private WithEvents _timerOff As Threading.Timer = Nothing
+    Private _timerOffLock As New Object
     Private _scannedNumbers As New Generic.Dictionary(Of String, Threading.Timer)
     Private _scanButtonPressed As Boolean = False
 #End Region
@@ -94,9 +95,14 @@ Public Class RFID : Inherits Scanner
         End SyncLock
     End Sub
 
-    Private Sub hTimerOff()
-        _timerOff.Dispose()
-        _timerOff = Nothing
+    Private Sub hTimerOff(ByVal iTimer As Object)
+        ' Runs on a pool thread with the timer that fired: one that has been cancelled or replaced
+        ' meanwhile does nothing.
+        SyncLock _timerOffLock
+            If _timerOff IsNot iTimer Then Exit Sub
+            _timerOff.Dispose()
+            _timerOff = Nothing
+        End SyncLock
         mTurnScannerOff()
     End Sub
 #End Region
@@ -123,7 +129,9 @@ Public Class RFID : Inherits Scanner
         If _form IsNot Nothing AndAlso _form.InvokeRequired Then
             _form.Invoke(New Action(AddressOf mTurnOff))
         Else
-            If _timerOff IsNot Nothing Then _timerOff.Dispose() : _timerOff = Nothing
+            SyncLock _timerOffLock
+                If _timerOff IsNot Nothing Then _timerOff.Dispose() : _timerOff = Nothing
+            End SyncLock
             _scanButtonPressed = False
             mTriggerDeRegister()
             mTurnScannerOff()
@@ -162,7 +170,9 @@ Public Class RFID : Inherits Scanner
         If _form IsNot Nothing AndAlso _form.InvokeRequired Then
             _form.Invoke(New Action(AddressOf mTurnScannerOn))
         Else
-            If _scanButtonPressed AndAlso _timerOff IsNot Nothing Then _timerOff.Dispose() : _timerOff = Nothing
+            SyncLock _timerOffLock
+                If _scanButtonPressed AndAlso _timerOff IsNot Nothing Then _timerOff.Dispose() : _timerOff = Nothing
+            End SyncLock
             SyncLock _scannedNumbers
                 _scannedNumbers = New Generic.Dictionary(Of String, Threading.Timer)
             End SyncLock
@@ -188,8 +198,12 @@ Public Class RFID : Inherits Scanner
     End Sub
 
     Private Sub mTurnScannerOffTimeout()
-        If _timerOff IsNot Nothing Then _timerOff.Dispose() : _timerOff = Nothing
-        _timerOff = New Threading.Timer(New Threading.TimerCallback(AddressOf hTimerOff), Nothing, TIMEOUT_SCANNER_OFF, Threading.Timeout.Infinite)
+        SyncLock _timerOffLock
+            If _timerOff IsNot Nothing Then _timerOff.Dispose() : _timerOff = Nothing
+            ' This constructor hands the timer itself to hTimerOff.
+            _timerOff = New Threading.Timer(New Threading.TimerCallback(AddressOf hTimerOff))
+            _timerOff.Change(TIMEOUT_SCANNER_OFF, Threading.Timeout.Infinite)
+        End SyncLock
     End Sub
 #End Region
 
