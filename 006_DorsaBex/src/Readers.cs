@@ -140,7 +140,8 @@ namespace DorsaBex
                            0,
                            IntPtr.Zero);
             
-            return handlerComunication != IntPtr.Zero;
+            // A failed CreateFile gives INVALID_HANDLE_VALUE (-1).
+            return handlerComunication != IntPtr.Zero && handlerComunication != new IntPtr(-1);
         }
 
         private void CloseCommunicaion() {
@@ -280,6 +281,11 @@ namespace DorsaBex
                 catch (ThreadAbortException)
                 {
                     return;
+                }
+                catch (Exception)
+                {
+                    // A reply too short for its address or a VER with a field that is no number
+                    // is dropped; the listener goes on with the next one.
                 }
                 finally { }
             }
