@@ -25,25 +25,29 @@ Namespace BRIGHT_Framework.NValidation
 
       Try
 
-        ' REPORTCOUNTRY is shared, so each request overwrites it for every later call, including
-        ' those running at the same time.
-        REPORTCOUNTRY = iRequest.ReportCountry
+        SyncLock INSTANCE
 
-        ' An AnalyseMethod not listed here returns the blank response without logging anything.
-        Select Case iRequest.AnalyseMethod
+          ' REPORTCOUNTRY and the animal type on INSTANCE are shared, so requests run one at a time
+          ' and each sets them for itself.
+          REPORTCOUNTRY = iRequest.ReportCountry
 
-          ' Current runs both engines but only returns the VBA result. The JS result is just
-          ' compared with it.
-          Case EAnalyseMethod.Current
-            _Response = mAnalyseCompare(iRequest.TagCountry, iRequest.TagNumber, iRequest.AnimalType, iRequest.InputType, iRequest.InputMethod)
+          ' An AnalyseMethod not listed here returns the blank response without logging anything.
+          Select Case iRequest.AnalyseMethod
 
-          Case EAnalyseMethod.Vba
-            _Response = mAnalyseVba(iRequest.TagCountry, iRequest.TagNumber, iRequest.AnimalType, iRequest.InputType, iRequest.InputMethod)
+            ' Current runs both engines but only returns the VBA result. The JS result is just
+            ' compared with it.
+            Case EAnalyseMethod.Current
+              _Response = mAnalyseCompare(iRequest.TagCountry, iRequest.TagNumber, iRequest.AnimalType, iRequest.InputType, iRequest.InputMethod)
 
-          Case EAnalyseMethod.Js
-            _Response = mAnalyseJs(iRequest.TagCountry, iRequest.TagNumber, iRequest.AnimalType, iRequest.InputType, iRequest.InputMethod)
+            Case EAnalyseMethod.Vba
+              _Response = mAnalyseVba(iRequest.TagCountry, iRequest.TagNumber, iRequest.AnimalType, iRequest.InputType, iRequest.InputMethod)
 
-        End Select
+            Case EAnalyseMethod.Js
+              _Response = mAnalyseJs(iRequest.TagCountry, iRequest.TagNumber, iRequest.AnimalType, iRequest.InputType, iRequest.InputMethod)
+
+          End Select
+
+        End SyncLock
 
       Catch ex As Exception
 
