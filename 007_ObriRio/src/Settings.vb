@@ -12,9 +12,6 @@ Class Settings
 
     Private Const INI_SECTION As String = "BRIGHT-NET"
 
-    Private Const CREDENTIALS_USERNAME As String = "BRIGHT"
-    Private Const CREDENTIALS_PASSWORD As String = "<password>"
-
     Private Const CLIENT_PRODUCT As String = "1"
 
     ''' <summary>
@@ -31,15 +28,19 @@ Class Settings
 
 #Region "Properties - Public"
 
+    ''' <summary>
+    ''' The server's account comes from the Settings.ini that ships with the program, not from the
+    ''' binary.
+    ''' </summary>
     Public Shared ReadOnly Property pCredentailsUsername As String
         Get
-            Return CREDENTIALS_USERNAME
+            Return Ini.mGet(INI_PATH, INI_SECTION, "CredentialsUsername", Nothing)
         End Get
     End Property
 
     Public Shared ReadOnly Property pCredentailsPassword As String
         Get
-            Return CREDENTIALS_PASSWORD
+            Return Ini.mGet(INI_PATH, INI_SECTION, "CredentialsPassword", Nothing)
         End Get
     End Property
 
