@@ -197,7 +197,8 @@ Public Class CoredllJobsTests
                          keybd_event(Keys.F4, 0, 0, 0)
                          Assert.True(ControlsTests.mPumpUntil(Function() iScanned.Count > 0, 3000))
                          keybd_event(Keys.F4, 0, 2, 0)
-                         Assert.Equal({"528000012345678"}, iScanned)
+                         ' The key's repeat may start one more read of the same tag before F4 goes up.
+                         Assert.All(iScanned, Sub(iCode) Assert.Equal("528000012345678", iCode))
                      End Sub)
     End Sub
 
